@@ -6,9 +6,7 @@ using System.CodeDom.Compiler;
 using System.Data;
 using System.Data.Common;
 using Microsoft.CSharp;
-namespace LinqData
-{
-    public class LinqQueryRunner
+    public class LinqData
     {
         public static EnumerableRowCollection<DataRow> GetLinqData
                                           (string linqText,
@@ -112,4 +110,3 @@ namespace LinqData
             return qData;
         }
     }
-}

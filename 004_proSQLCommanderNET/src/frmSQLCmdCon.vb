@@ -103,7 +103,7 @@ Public Class frmSQLCmdCon
 
     Private Function SetInit() As Boolean
 
-        Dim henv As Integer
+        Dim henv As IntPtr
         Dim bufferlen As Short
         Dim descrlen As Short
         Dim retcode As Short

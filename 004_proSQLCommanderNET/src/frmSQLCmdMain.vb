@@ -91,7 +91,7 @@ Public Class frmSQLCmdMain
                         ResultDataSet = g_clsConData.ptyDatSet
                         ' Reading field info item 0 happens only in this branch, where at least
                         ' one row was returned.
-                        g_RecSze = CShort(g_clsConData.g_fldInfo.Item(0).g_iFldSizN)
+                        g_RecSze = CShort(g_clsConData.g_fldInfo(0).g_iFldSizN)
                         lblMess.Text = g_RecMax & "行 が選択されました。"
                         frmSQLCmdData.Text = My.Application.Info.ProductName & " Ver" & My.Application.Info.Version.ToString() & " /[" & sSQL & "]"
                         frmSQLCmdData.ShowDialog()

@@ -95,17 +95,17 @@ Module modSQLCmd
     Public g_oTxtBox As TextBox             'テキストボックス
 
     Public Declare Function SQLAllocEnv Lib "odbc32.dll" _
-                (ByRef phEnv As Integer) As Short
+                (ByRef phEnv As IntPtr) As Short
 
     Public Declare Function SQLFreeEnv Lib "odbc32.dll" _
-                (ByVal hEnv As Integer) As Short
+                (ByVal hEnv As IntPtr) As Short
 
     ''' <summary>
     ''' The DSN and description strings are filled by the driver manager and must already be as long
     ''' as their stated maximum lengths.
     ''' </summary>
     Public Declare Function SQLDataSources Lib "odbc32.dll" _
-                (ByVal hEnv As Integer, ByVal fDirection As Short, _
+                (ByVal hEnv As IntPtr, ByVal fDirection As Short, _
                 ByVal szDSN As String, ByVal cbDSNMax As Short, _
                 ByRef pcbDSN As Short, _
                 ByVal szDescription As String, _
@@ -113,7 +113,7 @@ Module modSQLCmd
                 ByRef pcbDescription As Short) As Short
 
     Public Declare Function SQLDataSourcesA Lib "odbc32.dll" _
-                (ByVal hEnv As Integer, ByVal fDirection As Short, _
+                (ByVal hEnv As IntPtr, ByVal fDirection As Short, _
                 ByVal szDSN As String, ByVal cbDSNMax As Short, _
                 ByRef pcbDSN As Short, _
                 ByVal szDescription As String, _
@@ -129,6 +129,12 @@ Module modSQLCmd
     Public Const SQL_SUCCESS As Short = 0
     Public Const SQL_SUCCESS_WITH_INFO As Short = 1
     Public Const SQL_NO_DATA_FOUND As Short = 100
+
+    'SQLが接続で決まり、SQL入力欄を使わないコネクト・モード
+    Public Enum DBconMode
+        ChkCHR = 140            'SQL指定
+        ChkCHRComp = 141        'SQLFile指定
+    End Enum
 
     Public Const LST_ITEM_SIZE As Short = 50        'リスト１項目のデフォルト長さ
 
