@@ -1298,7 +1298,17 @@ FUNC_ERR:
                 ' The table list is refreshed only after a successful connect, and a failure
                 ' leaves earlier entries in g_tblInfo. On ODBC, GetSchema("Tables") returns
                 ' TABLE_SCHEM, TABLE_NAME and TABLE_TYPE, the columns GetTblInfo reads.
-                GetTblInfo(myOdbcConeciton.GetSchema("Tables"))
+                Dim objTblList As New DataTable
+                Try
+                    objTblList = myOdbcConeciton.GetSchema("Tables")
+                Catch
+                    ' GetSchema の無い ODBC (Mono) では、同じ一覧を INFORMATION_SCHEMA から読む
+                    Dim objTblCmd As New OdbcCommand("SELECT TABLE_SCHEMA AS TABLE_SCHEM, TABLE_NAME, TABLE_TYPE FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_SCHEMA NOT IN (?, ?) ORDER BY 1, 2", myOdbcConeciton)
+                    objTblCmd.Parameters.AddWithValue("@SYS1", "information_schema")
+                    objTblCmd.Parameters.AddWithValue("@SYS2", "pg_catalog")
+                    Call New OdbcDataAdapter(objTblCmd).Fill(objTblList)
+                End Try
+                GetTblInfo(objTblList)
             End If
             myOdbcConeciton.Close()
 

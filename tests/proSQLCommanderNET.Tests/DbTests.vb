@@ -1,0 +1,172 @@
+Imports System.Data.Odbc
+Imports System.IO
+
+''' <summary>データベース (ODBC, PostgreSQL): J3 接続, J5 SELECT, J6 DML, J7 補助, J8 切断, J9 フィルタ, J10 ソート, J12 出力</summary>
+Public Class DbTests
+    Private Const DSN As String = "SQLCMD_TEST:PostgreSQL Unicode"
+
+    ''' <summary>テスト用の表 items を作り直し、ダイアログから接続する。</summary>
+    Private Function ConnectDb(Optional ByVal h_sPass As String = "sqlcmd") As String
+        InitProgram()
+        Using oCon As New OdbcConnection("dsn=SQLCMD_TEST;uid=sqlcmd;pwd=sqlcmd")
+            oCon.Open()
+            For Each sSql As String In {"DROP TABLE IF EXISTS items", "CREATE TABLE items (id integer, name varchar(10), qty integer)",
+                                        "INSERT INTO items VALUES (1, 'pen', 5), (2, 'ink', 12), (3, 'nib', 7)"}
+                Call New OdbcCommand(sSql, oCon).ExecuteNonQuery()
+            Next
+        End Using
+        Dim fCon = OpenConDialog()
+        fCon.TabCtrl.SelectedIndex = 0
+        fCon.cmbDb.Text = DSN
+        fCon.txtUser.Text = "sqlcmd"
+        fCon.txtPass.Text = h_sPass
+        ConnectionStatus = 0
+        CallHandler(fCon, "cmdCon_Click")
+        Return fCon.lblMess.Text
+    End Function
+
+    ''' <summary>メイン画面のキー操作</summary>
+    Private Sub MainKey(ByVal h_iKey As Keys)
+        CallHandler(MyProject.Forms.frmSQLCmdMain, "frmSQLCmdMain_KeyDown", New KeyEventArgs(h_iKey))
+    End Sub
+
+    ''' <summary>J3 接続と J8 切断: 接続一覧に保存され、次の起動で DSN・ユーザー・パスワード・SQL が戻る。</summary>
+    <Fact>
+    Public Sub ConnectSavesAndRestoresConnection()
+        InitProgram()
+        Dim sList As String = Path.Combine(AppDir(), "lstSQLCommander.CON.txt")
+        File.Delete(sList)
+        Dim sMess As String = ConnectDb()
+        Assert.True(ConnectionStatus = 1, sMess)
+        Assert.EndsWith("/[SQLCMD_TEST]", MyProject.Forms.frmSQLCmdMain.Text)
+        Assert.Contains(g_clsConData.g_tblInfo, Function(t) t.g_sTblName = "items")
+        Assert.Equal({"<" & DSN & ">:=<sqlcmd>/<sqlcmd><RE>"}, File.ReadAllLines(sList))
+
+        MyProject.Forms.frmSQLCmdMain.txtSQL.Text = "select name" & vbCrLf & "from items"
+        CallHandler(MyProject.Forms.frmSQLCmdMain, "cmdCon_Click")
+        Assert.Equal("切断しました。", MyProject.Forms.frmSQLCmdMain.lblMess.Text)
+        Assert.Equal("接続", MyProject.Forms.frmSQLCmdMain.cmdCon.Text)
+
+        MyProject.Forms.frmSQLCmdMain.txtSQL.Text = ""
+        Dim fCon = OpenConDialog()
+        Assert.Equal({DSN, "sqlcmd", "sqlcmd"}, {fCon.cmbDb.Text, fCon.txtUser.Text, fCon.txtPass.Text})
+        Assert.Equal("select name" & vbCrLf & "from items", MyProject.Forms.frmSQLCmdMain.txtSQL.Text)
+        fCon.Hide()
+    End Sub
+
+    ''' <summary>接続の誤り: パスワードなし、パスワード違い。</summary>
+    <Fact>
+    Public Sub ConnectErrorsShowMessage()
+        Assert.Contains("パスワードが指定されていません。", ConnectDb(""))
+        Assert.Contains("データ接続に失敗しました。 /clsConData.ChkOdbcCon() でエラーが発生しました。", ConnectDb("wrong"))
+        Assert.NotEqual(1, CInt(ConnectionStatus))
+        MyProject.Forms.frmSQLCmdCon.Hide()
+    End Sub
+
+    ''' <summary>J5 SELECT と J6 INSERT/UPDATE/DELETE (SQL の誤りはメッセージ)。</summary>
+    <Fact>
+    Public Sub SelectAndDmlRun()
+        Dim sMess As String = ConnectDb()
+        Assert.True(ConnectionStatus = 1, sMess)
+        Assert.Equal("3行 が選択されました。", RunSql("-- all" & vbCrLf & "select * from items order by id"))
+        Assert.Equal({"1|pen|5", "2|ink|12", "3|nib|7"}, RowsText(ResultDataSet.Tables(0)))
+        Assert.Equal("items", g_sTblName)
+        Assert.Equal({"id", "name", "qty"}, Enumerable.Range(1, 3).Select(Function(i) g_clsConData.g_fldInfo(i).g_sFldName).ToArray)
+        Assert.Equal(g_clsConData.g_fldInfo(1).g_iFldSizN + g_clsConData.g_fldInfo(2).g_iFldSizN + g_clsConData.g_fldInfo(3).g_iFldSizN, CInt(g_RecSze))
+
+        Assert.StartsWith("1行 が正常に追加されました。", RunSql("INSERT INTO items VALUES (4, 'cap', 1)"))
+        Assert.StartsWith("2行 が正常に更新されました。", RunSql("UPDATE items SET qty = 0 WHERE id > 2"))
+        Assert.StartsWith("1行 が正常に削除されました。", RunSql("DELETE FROM items WHERE id = 1"))
+        Assert.Equal("データが選択されませんでした。", RunSql("select * from items where id = 1"))
+        Assert.StartsWith("ＳＱＬ発行に失敗しました。-Update /clsConData.ExeOdbcCmd() でエラーが発生しました。", RunSql("UPDATE nosuch SET a = 1"))
+        Disconnect()
+    End Sub
+
+    ''' <summary>J7: Ctrl+T (表の一覧), Ctrl+F (列の一覧) はカーソル位置に名前を入れ、Ctrl+B はコメントを切り替える。</summary>
+    <Fact>
+    Public Sub EditorHelpersInsertNames()
+        Dim sMess As String = ConnectDb()
+        Assert.True(ConnectionStatus = 1, sMess)
+        Dim txtSQL = MyProject.Forms.frmSQLCmdMain.txtSQL
+        txtSQL.Text = "select  from "
+        txtSQL.SelectionStart = txtSQL.TextLength
+        Dim fTbl = MyProject.Forms.frmSQLCmdTbl
+        WhenShown(fTbl, Sub() fTbl.lstTbl.SelectedItem = fTbl.lstTbl.Items.Cast(Of Object).First(Function(o) o.ToString = "items"),
+                  Sub() MainKey(Keys.Control Or Keys.T))
+        Assert.Equal("select  from items", txtSQL.Text)
+
+        RunSql("select * from items")
+        txtSQL.Text = "select  from items"
+        txtSQL.SelectionStart = 7
+        Dim fFld = MyProject.Forms.frmSQLCmdFld
+        WhenShown(fFld, Sub()
+                            fFld.lstFld.SetSelected(0, True)
+                            fFld.lstFld.SetSelected(2, True)
+                        End Sub, Sub() MainKey(Keys.Control Or Keys.F))
+        Assert.Equal("select id,qty from items", txtSQL.Text)
+
+        MainKey(Keys.Control Or Keys.A)
+        MainKey(Keys.Control Or Keys.B)
+        Assert.Equal("--select id,qty from items", txtSQL.Text)
+        MainKey(Keys.Control Or Keys.A)
+        MainKey(Keys.Control Or Keys.B)
+        Assert.Equal("select id,qty from items", txtSQL.Text)
+        Disconnect()
+    End Sub
+
+    ''' <summary>J9 フィルタ, J10 ソート, J12 出力 (CSV/TXT/SQL): 画面どおりの行が既定のオプションで出る。</summary>
+    <Fact>
+    Public Sub FilterSortAndExportFollowTheGrid()
+        Dim sMess As String = ConnectDb()
+        Assert.True(ConnectionStatus = 1, sMess)
+        RunSql("select * from items")
+        Dim fData = MyProject.Forms.frmSQLCmdData
+        Dim fFil = MyProject.Forms.frmSQLCmdFilter
+        Dim fSrt = MyProject.Forms.frmSQLCmdSort
+        Dim sDir As String = NewWorkDir()
+        Try
+            fFil.txtSQL.Text = "qty > 100"
+            CallHandler(fFil, "cmdExec_Click")
+            Assert.Equal("データフィルタされたデータはありませんでした。", fFil.lblMess.Text)
+            fFil.txtSQL.Text = "qty > 5"
+            CallHandler(fFil, "cmdExec_Click")
+            Assert.Equal("2件のデータがフィルタ選択されました。", fData.txtMess.Text)
+
+            fSrt.txtSQL.Text = "nosuch desc"
+            CallHandler(fSrt, "cmdExec_Click")
+            Assert.StartsWith("データソートに失敗しました。", fSrt.lblMess.Text)
+            fSrt.txtSQL.Text = "qty"
+            CallHandler(fSrt, "cmdExec_Click")
+            Assert.Equal({"3|nib|7", "2|ink|12"}, CType(fData.grdData.DataSource, Data.DataView).Cast(Of Data.DataRowView).Select(Function(r) String.Join("|", r.Row.ItemArray)).ToArray)
+
+            Dim fExp = MyProject.Forms.frmSQLCmdExp
+            fExp.Show()
+            For Each sErr As String() In {New String() {"", "出力先ファイル名を指定してください。"},
+                                         New String() {Path.Combine(sDir, "none", "x.csv"), "出力先フォルダが存在しません。"}}
+                fExp.txtExpFile.Text = sErr(0)
+                CallHandler(fExp, "cmdExp_Click")
+                Assert.Equal(sErr(1), fExp.lblMess.Text)
+            Next
+            fExp.txtExpFile.Text = Path.Combine(sDir, "out.csv")
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.StartsWith("2件のデータを出力しました。", fExp.lblMess.Text)
+            Assert.Equal({"""id"",""name"",""qty""", """3"",""nib"",""7""", """2"",""ink"",""12"""},
+                         File.ReadAllLines(Path.Combine(sDir, "out.csv"), SJIS))
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.Equal("出力先ファイルが既に存在します。", fExp.lblMess.Text)
+
+            fExp.rdoExpDat.Checked = True
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.Equal("3nib72ink12", File.ReadAllText(Path.Combine(sDir, "out.txt"), SJIS))
+            fExp.rdoExpIns.Checked = True
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.Equal({"INSERT INTO items (id,name,qty)  VALUES ('3','nib','7');", "INSERT INTO items (id,name,qty)  VALUES ('2','ink','12');"},
+                         File.ReadAllLines(Path.Combine(sDir, "out.sql"), SJIS))
+            CallHandler(fExp, "cmdEnd_Click")
+        Finally
+            fData.Close()
+            Disconnect()
+        End Try
+    End Sub
+
+End Class
