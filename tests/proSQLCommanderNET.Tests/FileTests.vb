@@ -176,4 +176,49 @@ Public Class FileTests
         End Try
     End Sub
 
+    ''' <summary>Excel (型4: 見出しなし, 型5: 見出しあり) の接続・SELECT と XLS 出力 (J12)。</summary>
+    <Fact>
+    Public Sub ExcelFileConnectsAndExportsXls()
+        Dim sDir As String = NewWorkDir()
+        Dim sXls As String = Path.Combine(sDir, "sales.xls")
+        Dim oBook As New NPOI.HSSF.UserModel.HSSFWorkbook
+        Dim oSheet = oBook.CreateSheet("売上")
+        For iRow As Integer = 0 To 2
+            oSheet.CreateRow(iRow).CreateCell(0).SetCellValue({"品名", "鉛筆", "インク"}(iRow))
+        Next
+        oSheet.GetRow(0).CreateCell(1).SetCellValue("QTY")
+        oSheet.GetRow(1).CreateCell(1).SetCellValue(3)
+        oSheet.GetRow(2).CreateCell(1).SetCellValue(9)
+        Using oStrm As New FileStream(sXls, FileMode.Create)
+            oBook.Write(oStrm)
+        End Using
+        Try
+            Dim sMess As String = ConnectFile(4, sXls)
+            Assert.True(ConnectionStatus = 1, sMess)
+            Assert.Equal("売上", g_SheetNm)
+            Assert.Equal("3行 が選択されました。", RunSql("select F1 from @FILE"))
+            Disconnect()
+
+            sMess = ConnectFile(5, sXls)
+            Assert.True(ConnectionStatus = 1, sMess)
+            Assert.Equal("1行 が選択されました。", RunSql("select * from @FILE where QTY > 5"))
+            Assert.Equal({"インク|9"}, RowsText(ResultDataSet.Tables(0)))
+
+            Dim fExp = MyProject.Forms.frmSQLCmdExp
+            fExp.Show()
+            fExp.rdoExpXls.Checked = True
+            fExp.txtExpFile.Text = Path.Combine(sDir, "out.xls")
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.StartsWith("1件のデータを出力しました。", fExp.lblMess.Text)
+            CallHandler(fExp, "cmdEnd_Click")
+            Using oStrm As New FileStream(Path.Combine(sDir, "out.xls"), FileMode.Open)
+                Dim oOut = New NPOI.HSSF.UserModel.HSSFWorkbook(oStrm).GetSheetAt(0)
+                Assert.Equal({"品名", "QTY", "インク", "9"}, {oOut.GetRow(0).GetCell(0).StringCellValue, oOut.GetRow(0).GetCell(1).StringCellValue,
+                                                          oOut.GetRow(1).GetCell(0).StringCellValue, oOut.GetRow(1).GetCell(1).StringCellValue})
+            End Using
+        Finally
+            Disconnect()
+        End Try
+    End Sub
+
 End Class
