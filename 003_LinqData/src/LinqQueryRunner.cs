@@ -34,9 +34,9 @@ using Microsoft.CSharp;
             cParams.ReferencedAssemblies.Add("System.Deployment.dll");
             cParams.ReferencedAssemblies.Add("System.Drawing.dll");
             cParams.ReferencedAssemblies.Add("System.Windows.Forms.dll");
-            cParams.ReferencedAssemblies.Add(@"C:\Program Files\Reference Assemblies\Microsoft\Framework\v3.5\System.core.dll");
-            cParams.ReferencedAssemblies.Add(@"C:\Program Files\Reference Assemblies\Microsoft\Framework\v3.5\System.Xml.Linq.dll");
-            cParams.ReferencedAssemblies.Add(@"C:\Program Files\Reference Assemblies\Microsoft\Framework\v3.5\System.data.DataSetExtensions.dll");
+            cParams.ReferencedAssemblies.Add("System.Core.dll");
+            cParams.ReferencedAssemblies.Add("System.Xml.Linq.dll");
+            cParams.ReferencedAssemblies.Add("System.Data.DataSetExtensions.dll");
             cParams.ReferencedAssemblies.Add("Microsoft.VisualBasic.dll");
             cParams.ReferencedAssemblies.Add("mscorlib.dll");
 

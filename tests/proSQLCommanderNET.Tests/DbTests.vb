@@ -169,4 +169,27 @@ Public Class DbTests
         End Try
     End Sub
 
+    ''' <summary>J11 LINQ: where の問合せで行を絞り、構文誤りは (行:桁) ERR: のメッセージ。</summary>
+    <Fact>
+    Public Sub LinqQueryFiltersGrid()
+        Dim sMess As String = ConnectDb()
+        Assert.True(ConnectionStatus = 1, sMess)
+        RunSql("select * from items")
+        Dim fLnq = MyProject.Forms.frmSQLCmdLinq
+        Try
+            fLnq.txtSQL.Text = "from r in @DATA where (int)r[""qty""] > 5 and (string)r[""name""] = ""nib"" select r"
+            CallHandler(fLnq, "cmdExec_Click")
+            Assert.Equal("1件のデータがＬＩＮＱ抽出されました。", fLnq.lblMess.Text)
+            Assert.True(UseLinqSql)
+            Assert.Equal({"3|nib|7"}, RowsText(LinqRows.CopyToDataTable))
+
+            fLnq.txtSQL.Text = "from r in @DATA wher r select r"
+            CallHandler(fLnq, "cmdExec_Click")
+            Assert.Matches("^\(001:0\d\d\) ERR:", fLnq.lblMess.Text)
+        Finally
+            MyProject.Forms.frmSQLCmdData.Close()
+            Disconnect()
+        End Try
+    End Sub
+
 End Class

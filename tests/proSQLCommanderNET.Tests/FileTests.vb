@@ -31,7 +31,16 @@ Public Class FileTests
         Assert.Equal({"Col1=CODE Char Width 4", "Col2=NAME Char Width 4", "Col3=QTY Integer Width 3"}, sIni.Where(Function(s) s Like "Col#*").ToArray)
         Assert.Equal(sCopy.ToUpper, File.ReadAllLines(Path.Combine(AppDir(), "lstSQLCommander.CPY.txt")).Last.Split("="c)(1))
 
-        Assert.Equal("1行 が選択されました。", RunSql("select * from @FILE where QTY > 100"))
+        ' 結果の画面でセルに入ると、状態行に位置・レコード長・オフセット:長さ・項目・型・値・16進が出る
+        Dim fData = MyProject.Forms.frmSQLCmdData
+        Dim sStatus As String = ""
+        MyProject.Forms.frmSQLCmdMain.txtSQL.Text = "select * from @FILE where QTY > 100"
+        WhenShown(fData, Sub()
+                             fData.grdData.CurrentCell = fData.grdData(1, 0)
+                             sStatus = fData.txtMess.Text
+                         End Sub, Sub() CallHandler(MyProject.Forms.frmSQLCmdMain, "cmdExec_Click"))
+        Assert.Equal("1行 が選択されました。", MyProject.Forms.frmSQLCmdMain.lblMess.Text)
+        Assert.Equal("1/1ﾚｺｰﾄﾞ     ﾚｺｰﾄﾞ長:11 [004：004]     NAME X(004)     漢字 [6F22 5B57]", sStatus)
         Assert.Equal({"B002|漢字|345"}, RowsText(ResultDataSet.Tables(0)))
         Assert.Equal(11, g_clsConData.g_fldInfo(0).g_iFldSizN)
 
@@ -216,6 +225,40 @@ Public Class FileTests
                 Assert.Equal({"品名", "QTY", "インク", "9"}, {oOut.GetRow(0).GetCell(0).StringCellValue, oOut.GetRow(0).GetCell(1).StringCellValue,
                                                           oOut.GetRow(1).GetCell(0).StringCellValue, oOut.GetRow(1).GetCell(1).StringCellValue})
             End Using
+        Finally
+            Disconnect()
+        End Try
+    End Sub
+
+    ''' <summary>J12 COB / INI: 結果の項目からコピー句と schema.ini を書く。</summary>
+    <Fact>
+    Public Sub CopybookAndSchemaExport()
+        Dim sDir As String = NewWorkDir()
+        Dim sCopy As String = MakeCopybook(sDir, "000100 01  REC.", "000200     03  CODE  PIC X(4).", "000300     03  QTY   PIC 9(3).")
+        Dim sDat As String = Path.Combine(sDir, "rec.dat")
+        File.WriteAllText(sDat, "A001012B002345", SJIS)
+        Try
+            Dim sMess As String = ConnectFile(0, sDat, sCopy)
+            Assert.True(ConnectionStatus = 1, sMess)
+            RunSql("select * from @FILE")
+            Dim fExp = MyProject.Forms.frmSQLCmdExp
+            fExp.Show()
+            fExp.rdoExpCob.Checked = True
+            fExp.txtExpFile.Text = Path.Combine(sDir, "out.cob")
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.StartsWith("1件のデータを出力しました。", fExp.lblMess.Text)
+            Dim sName As String = StrConv("CODE", VbStrConv.Wide) & Space(24)
+            Assert.Equal({"000001 01  rec_cl.dat.", "000002     03  " & sName & "  PIC  X(004).", "000003     03  " & StrConv("QTY", VbStrConv.Wide) & Space(26) & "  PIC  9(003)."},
+                         File.ReadAllLines(Path.Combine(sDir, "out.cob"), SJIS))
+
+            fExp.rdoExpSch.Checked = True
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.StartsWith("1件のデータを出力しました。", fExp.lblMess.Text)
+            Assert.Equal({"[schewk_cl.cob]", "ColNameHeader=False", "Format=FixedLength", "FixedFormat=RaggedEdge", "CharacterSet=OEM", "MaxScanRows=0",
+                          "Col1=" & StrConv("CODE", VbStrConv.Wide) & " Char Width 4", "Col2=" & StrConv("QTY", VbStrConv.Wide) & " Integer Width 3"},
+                         File.ReadAllLines(Path.Combine(sDir, "out.ini"), SJIS))
+            Assert.False(File.Exists(Path.Combine(sDir, "schewk.cob")))
+            CallHandler(fExp, "cmdEnd_Click")
         Finally
             Disconnect()
         End Try

@@ -1,3 +1,5 @@
+Imports System.IO
+
 ''' <summary>J1 起動, J2 ODBC データソース一覧, J14 印刷</summary>
 Public Class StartTests
 
@@ -38,6 +40,31 @@ Public Class StartTests
                       oCmn.CnvFNFolderName(sFile, False), oCmn.CnvFNFullPathName(sFile, False)})
         Assert.True(oCmn.ChkFNFile(sFile) And oCmn.ChkFNFolder(sDir) And oCmn.PrcFCCopy(sFile, sFile & "2") And oCmn.PrcFCDelete(sFile))
         Assert.False(oCmn.ChkFNFile(sFile))
+    End Sub
+
+    ''' <summary>J15: ODBC ボタンが stubs の odbcad32.exe を起動し、ダイアログはそのまま使える。</summary>
+    <Fact>
+    Public Sub OdbcButtonRunsAdministratorStandIn()
+        Dim sStubs As String = Path.Combine(Path.GetDirectoryName(TestsDir()), "stubs")
+        Environment.SetEnvironmentVariable("PATH", sStubs & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Dim fCon = OpenConDialog()
+        CallHandler(fCon, "cmdODBC_Click")
+        Assert.True(fCon.Visible)
+        fCon.Hide()
+    End Sub
+
+    ''' <summary>J1: 未接続のメイン画面が前面に来ると接続ダイアログが開く。</summary>
+    <Fact>
+    Public Sub MainWindowActivatedOpensConnectDialog()
+        InitProgram()
+        MyProject.Forms.frmSQLCmdCon.Dispose()
+        Dim fCon = MyProject.Forms.frmSQLCmdCon
+        Dim iItems As Integer = 0
+        ConnectionStatus = 0
+        WhenShown(fCon, Sub() iItems = fCon.cmbDb.Items.Count,
+                  Sub() CallHandler(MyProject.Forms.frmSQLCmdMain, "frmSQLCmdMain_Activated"))
+        Assert.True(iItems > 0)
+        Assert.StartsWith("proSQLCommander.NET Ver", MyProject.Forms.frmSQLCmdMain.Text)
     End Sub
 
 End Class
