@@ -174,10 +174,7 @@ Public Class clsGetCopy
                 Case "N", "G"
                     bWide = True
                     h_iSize += iRep * 2
-                Case "X", "A", "?"
-                    bChar = True
-                    h_iSize += iRep
-                Case Else                   ' 編集文字 Z * , . + - B 0 / など
+                Case Else                   ' X A ? と編集文字 Z * , . + - B 0 / など
                     bChar = True
                     h_iSize += iRep
             End Select
