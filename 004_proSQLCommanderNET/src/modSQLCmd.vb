@@ -1097,7 +1097,7 @@ L0:
         Dim w_rtn As String = ""    'SQL文字列
         Dim w_Fm As Integer         '添字
 
-        w_Lin = Split(h_SQL, vbNewLine)
+        w_Lin = Split(Replace(h_SQL, vbNewLine, vbLf), vbLf)   'LF だけの改行 (Mono の TextBox) も行の区切り
 
         For w_Fm = 1 To w_Lin.Length
             ' Only lines starting with "--" in the first column are dropped. Lines are joined with
@@ -1129,6 +1129,7 @@ L0:
         '                                               2:コメントの破棄
         Dim w_sRtn As String = ""           'SQL文字列
         Dim iFmx As Integer                 '添字
+        h_SQL = Replace(Replace(h_SQL, vbNewLine, vbLf), vbLf, vbNewLine)   'LF だけの改行 (Mono の TextBox) も CR LF にそろえる
         '       自動判別時の動作設定
         If h_iCmtOn = 0 Then
             ' In automatic mode the first line decides the action. Text that starts with "--" is

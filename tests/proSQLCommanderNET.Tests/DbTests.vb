@@ -68,7 +68,7 @@ Public Class DbTests
     Public Sub SelectAndDmlRun()
         Dim sMess As String = ConnectDb()
         Assert.True(ConnectionStatus = 1, sMess)
-        Assert.Equal("3行 が選択されました。", RunSql("-- all" & vbCrLf & "select * from items order by id"))
+        Assert.Equal("3行 が選択されました。", RunSql("-- all" & vbLf & "select * from items" & vbLf & "order by id"))
         Assert.Equal({"1|pen|5", "2|ink|12", "3|nib|7"}, RowsText(ResultDataSet.Tables(0)))
         Assert.Equal("items", g_sTblName)
         Assert.Equal({"id", "name", "qty"}, Enumerable.Range(1, 3).Select(Function(i) g_clsConData.g_fldInfo(i).g_sFldName).ToArray)
@@ -82,7 +82,7 @@ Public Class DbTests
         Disconnect()
     End Sub
 
-    ''' <summary>J7: Ctrl+T (表の一覧), Ctrl+F (列の一覧) はカーソル位置に名前を入れ、Ctrl+B はコメントを切り替える。</summary>
+    ''' <summary>J7: Ctrl+T (表の一覧), Ctrl+F (列の一覧) はカーソル位置に名前を入れ、Ctrl+B は各行 (LF 改行も) のコメントを切り替える。</summary>
     <Fact>
     Public Sub EditorHelpersInsertNames()
         Dim sMess As String = ConnectDb()
@@ -105,12 +105,13 @@ Public Class DbTests
                         End Sub, Sub() MainKey(Keys.Control Or Keys.F))
         Assert.Equal("select id,qty from items", txtSQL.Text)
 
+        txtSQL.Text = "select id,qty" & vbLf & "from items"
         MainKey(Keys.Control Or Keys.A)
         MainKey(Keys.Control Or Keys.B)
-        Assert.Equal("--select id,qty from items", txtSQL.Text)
+        Assert.Equal("--select id,qty" & vbCrLf & "--from items", txtSQL.Text)
         MainKey(Keys.Control Or Keys.A)
         MainKey(Keys.Control Or Keys.B)
-        Assert.Equal("select id,qty from items", txtSQL.Text)
+        Assert.Equal("select id,qty" & vbCrLf & "from items", txtSQL.Text)
         Disconnect()
     End Sub
 
