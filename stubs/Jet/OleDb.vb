@@ -123,12 +123,16 @@ Namespace Global.System.Data.OleDb
                 iColMax = h_lstCols.Count
             End If
             For iCol As Integer = 0 To iColMax - 1
+                ' schema.ini に型の無い列: 空でない値が全て数値なら Decimal、それ以外は文字列
+                Dim iIdx As Integer = iCol
+                Dim lstVal = h_lstRows.Skip(If(h_bHdr, 1, 0)).Select(Function(r) If(iIdx < r.Length, r(iIdx).Trim, "")).Where(Function(v) v <> "")
+                Dim oType As Type = If(lstVal.Any AndAlso lstVal.All(Function(v) CnvValue(v, GetType(Decimal)) IsNot DBNull.Value), GetType(Decimal), GetType(String))
                 If h_lstCols IsNot Nothing AndAlso iCol < h_lstCols.Count Then
                     oTbl.Columns.Add(h_lstCols(iCol).Key, h_lstCols(iCol).Value)
                 ElseIf h_bHdr AndAlso h_lstRows.Count > 0 AndAlso iCol < h_lstRows(0).Length AndAlso h_lstRows(0)(iCol).Trim <> "" Then
-                    oTbl.Columns.Add(h_lstRows(0)(iCol).Trim, GetType(String))
+                    oTbl.Columns.Add(h_lstRows(0)(iCol).Trim, oType)
                 Else
-                    oTbl.Columns.Add("F" & CStr(iCol + 1), GetType(String))
+                    oTbl.Columns.Add("F" & CStr(iCol + 1), oType)
                 End If
             Next
             For iRow As Integer = If(h_bHdr, 1, 0) To h_lstRows.Count - 1
@@ -237,7 +241,7 @@ Namespace Global.System.Data.OleDb
             Return MakeTable(lstRows, h_bHdr)
         End Function
 
-        ' *** Excel 8.0: .xls のシートを NPOI で読む。数値だけの列は Double
+        ' *** Excel 8.0: .xls のシートを NPOI で読む
         Private Function ReadExcel(ByVal h_sFile As String, ByVal h_sSheet As String, ByVal h_bHdr As Boolean) As DataTable
             Dim lstRows As New List(Of String())
             Using oStrm As New FileStream(CnvPath(h_sFile), FileMode.Open, FileAccess.Read)
@@ -250,17 +254,7 @@ Namespace Global.System.Data.OleDb
                     lstRows.Add(Enumerable.Range(0, Math.Max(0, CInt(oRow.LastCellNum))).Select(Function(c) oFmt.FormatCellValue(oRow.GetCell(c))).ToArray)
                 Next
             End Using
-            Dim oTbl As DataTable = MakeTable(lstRows, h_bHdr)
-            Dim oNum As New DataTable("Table")
-            For Each oCol As DataColumn In oTbl.Columns
-                Dim dWork As Double
-                Dim bNum As Boolean = oTbl.Rows.Count > 0 AndAlso oTbl.AsEnumerable.All(Function(r) r.IsNull(oCol) OrElse CStr(r(oCol)) = "" OrElse Double.TryParse(CStr(r(oCol)), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, dWork))
-                oNum.Columns.Add(oCol.ColumnName, If(bNum, GetType(Double), GetType(String)))
-            Next
-            For Each oRow As DataRow In oTbl.Rows
-                oNum.Rows.Add(oRow.ItemArray.Select(Function(v) If(v Is DBNull.Value OrElse CStr(v) = "", CObj(DBNull.Value), v)).ToArray)
-            Next
-            Return oNum
+            Return MakeTable(lstRows, h_bHdr)
         End Function
 
     End Class

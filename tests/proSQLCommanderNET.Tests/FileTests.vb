@@ -126,7 +126,7 @@ Public Class FileTests
         MyProject.Forms.frmSQLCmdCon.Hide()
     End Sub
 
-    ''' <summary>CSV: 見出しあり (121) と なし (120, F1..)、TOP / WHERE / ORDER BY。</summary>
+    ''' <summary>CSV: 見出しあり (121) と なし (120, F1..)、TOP / WHERE / ORDER BY (数値だけの列は数値の順)。</summary>
     <Fact>
     Public Sub CsvFilesConnectWithAndWithoutHeader()
         Dim sDir As String = NewWorkDir()
@@ -137,6 +137,8 @@ Public Class FileTests
             Assert.True(ConnectionStatus = 1, sMess)
             Assert.Equal("2行 が選択されました。", RunSql("select top 2 NAME, ID from @FILE where ID <> '1' order by NAME desc"))
             Assert.Equal({"み,かん|2", "ぶどう|3"}, RowsText(ResultDataSet.Tables(0)))
+            RunSql("select QTY from @FILE order by QTY")
+            Assert.Equal({"5", "7", "12"}, RowsText(ResultDataSet.Tables(0)))
             Disconnect()
 
             sMess = ConnectFile(2, sCsv)
