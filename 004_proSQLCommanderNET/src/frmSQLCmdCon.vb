@@ -332,7 +332,7 @@ L0:
                 If Me.Controls(ix - 1).Focused _
                    And Mid(Me.Controls(ix - 1).Name, 1, 3) <> "cmd" Then
                     p_iKeyCan = 1
-                    SendKeys.SendWait("{TAB}")
+                    SendKeys.Send("{TAB}")
                 End If
             Next
         Else
@@ -386,7 +386,7 @@ L0:
         If p_iFcsCan = 1 Then
             e.Handled = True
             p_iFcsCan = 0
-            SendKeys.SendWait("{TAB}")
+            SendKeys.Send("{TAB}")
         End If
 
     End Sub

@@ -501,7 +501,7 @@ L0:
                         ' it.
                         If Me.Controls(iFor - 1).ContainsFocus AndAlso Mid(Me.Controls(iFor - 1).Name, 1, 8) = "GroupBox" Then
                             p_iKeyCan = 1
-                            SendKeys.SendWait("{TAB}")
+                            SendKeys.Send("{TAB}")
                         End If
                     Next
                 End If

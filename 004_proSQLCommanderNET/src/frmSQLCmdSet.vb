@@ -194,7 +194,7 @@ Public Class frmSQLCmdSet
                                     p_iKeyCan = 1
                                     ' The Tab follows the TabIndex order, so each combo box moves
                                     ' to the next one.
-                                    Call Windows.Forms.SendKeys.SendWait("{TAB}")
+                                    Call Windows.Forms.SendKeys.Send("{TAB}")
                                 End If
                             End If
                         Next
