@@ -197,9 +197,9 @@ Public Class frmSQLCmdCon
             .ShowDialog()
             sFleNam = CDlgOpen.FileName
             If sFleNam <> "" Then
-                ' A cancelled dialog keeps the bare name preset earlier, which has no backslash.
-                ' So only a path picked in the dialog replaces the box.
-                If InStrRev(sFleNam, "\") > 0 Then
+                ' A cancelled dialog keeps the bare name preset earlier, which has no directory
+                ' separator. So only a path picked in the dialog replaces the box.
+                If InStrRev(sFleNam, IO.Path.DirectorySeparatorChar) > 0 Then
                     txtFile.Text = sFleNam
                 End If
             End If
@@ -243,7 +243,7 @@ L0:
             .ShowDialog()
             sFleNam = CDlgOpen.FileName
             If sFleNam <> "" Then
-                If InStrRev(sFleNam, "\") > 0 Then
+                If InStrRev(sFleNam, IO.Path.DirectorySeparatorChar) > 0 Then
                     txtCopy.Text = sFleNam
                 End If
             End If

@@ -467,10 +467,10 @@ L1:
         CDlgSave.CheckPathExists = True
         CDlgSave.ShowDialog()
 
-        ' The dialog result is not checked. The backslash test accepts only a name that includes a
-        ' folder, so a bare base name left in FileName does not replace the text box.
+        ' The dialog result is not checked. The directory separator test accepts only a name that
+        ' includes a folder, so a bare base name left in FileName does not replace the text box.
         If CDlgSave.FileName <> "" Then
-            If InStrRev(CDlgSave.FileName, "\") > 0 Then
+            If InStrRev(CDlgSave.FileName, IO.Path.DirectorySeparatorChar) > 0 Then
                 txtExpFile.Text = cnvTxtFile(CDlgSave.FileName, sExpType)
             End If
         End If
