@@ -21,6 +21,7 @@ Public Class frmSQLCmdData
 		'// 右クリックメニュー表示準備
 		'///////////////////////////////////////////////////////////////////////
 		grdData.ContextMenuStrip = ContextMenuStrip1
+		frmSQLCmdData_Resize(eventSender, eventArgs)     'Mono: 拡大縮小の後に一度配置する
 
 		
 	End Sub

@@ -134,6 +134,7 @@ Friend Class frmSQLCmdFilter
 		End If
 
 		p_iKeyCan = 0
+		frmSQLCmdFilter_Resize(eventSender, eventArgs)     'Mono: 拡大縮小の後に一度配置する
 
 	End Sub
 

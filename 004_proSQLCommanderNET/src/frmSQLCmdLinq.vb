@@ -351,6 +351,7 @@ Public Class frmSQLCmdLinq
         txtSQL.SelectionLength = 0
 
         p_iKeyCan = 0
+        frmSQLCmdLinq_Resize(sender, e)     'Mono: 拡大縮小の後に一度配置する
 
     End Sub
 

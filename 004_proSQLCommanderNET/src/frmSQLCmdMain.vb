@@ -211,6 +211,7 @@ cmdExec_Click_Error:
 
     Private Sub frmSQLCmdMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         p_iKeyCan = 0       '>>>1.0.1.8 Cr_SQLdmiを右クッリクすると選択範囲が解除される
+        frmSQLCmdMain_Resize(sender, e)     'Mono: 拡大縮小の後に一度配置する
     End Sub
 
     Private Sub frmSQLCmdMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

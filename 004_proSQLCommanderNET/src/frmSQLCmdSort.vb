@@ -167,6 +167,7 @@ Public Class frmSQLCmdSort
 
         ' Reset so a flag left from an earlier run cannot swallow the first key press.
         p_iKeyCan = 0
+        frmSQLCmdSort_Resize(sender, e)     'Mono: 拡大縮小の後に一度配置する
 
     End Sub
 

@@ -67,4 +67,26 @@ Public Class StartTests
         Assert.StartsWith("proSQLCommander.NET Ver", MyProject.Forms.frmSQLCmdMain.Text)
     End Sub
 
+    ''' <summary>メイン・結果・フィルタ・ソート・LINQ の画面: 開いたとき、下端のボタンや状態行は画面の内にあり、入力欄や表はその上。</summary>
+    <Fact>
+    Public Sub FormsPlaceBottomControlsWhenShown()
+        InitProgram()
+        ConnectionStatus = -1
+        Dim fMain As New frmSQLCmdMain, fData As New frmSQLCmdData, fFil As New frmSQLCmdFilter, fSrt As New frmSQLCmdSort, fLnq As New frmSQLCmdLinq
+        ' 上の入力欄や表と、下端のボタンや状態行の組
+        Dim oCtl() As Control = {fMain.txtSQL, fMain.cmdEnd, fData.grdData, fData.txtMess, fFil.txtSQL, fFil.cmdEnd,
+                                 fSrt.txtSQL, fSrt.cmdEnd, fLnq.txtSQL, fLnq.cmdEnd}
+        For iCtl As Integer = 0 To oCtl.Length - 1 Step 2
+            Dim oForm As Form = oCtl(iCtl).FindForm
+            oForm.Show()
+            Try
+                Dim iTop As Integer = oForm.PointToClient(oCtl(iCtl + 1).Parent.PointToScreen(oCtl(iCtl + 1).Location)).Y
+                Assert.True(iTop + oCtl(iCtl + 1).Height <= oForm.ClientSize.Height And oCtl(iCtl).Bottom <= iTop,
+                            oForm.Name & ": " & oCtl(iCtl).Bottom & " " & iTop & "+" & oCtl(iCtl + 1).Height & " / " & oForm.ClientSize.Height)
+            Finally
+                oForm.Close()
+            End Try
+        Next
+    End Sub
+
 End Class
