@@ -175,6 +175,8 @@ cmdExec_Click_Error:
             Case 0
                 ' 接続フォーム表示
                 frmSQLCmdCon.ShowDialog()
+                ' Mono raises no Activated when the dialog closes: set the buttons for the new status here.
+                If ConnectionStatus <> 0 Then frmSQLCmdMain_Activated(sender, e)
 
             Case -1
                 ' 未接続

@@ -16,14 +16,19 @@ Public Class DbTests
             Next
         End Using
         Dim fCon = OpenConDialog()
-        fCon.TabCtrl.SelectedIndex = 0
-        fCon.cmbDb.Text = DSN
-        fCon.txtUser.Text = "sqlcmd"
-        fCon.txtPass.Text = h_sPass
         ConnectionStatus = 0
-        CallHandler(fCon, "cmdCon_Click")
+        FillAndConnect(fCon, h_sPass)
         Return fCon.lblMess.Text
     End Function
+
+    ''' <summary>接続ダイアログのデータベースタブに書いて 接続 を押す。</summary>
+    Private Sub FillAndConnect(ByVal h_fCon As frmSQLCmdCon, ByVal h_sPass As String)
+        h_fCon.TabCtrl.SelectedIndex = 0
+        h_fCon.cmbDb.Text = DSN
+        h_fCon.txtUser.Text = "sqlcmd"
+        h_fCon.txtPass.Text = h_sPass
+        CallHandler(h_fCon, "cmdCon_Click")
+    End Sub
 
     ''' <summary>メイン画面のキー操作</summary>
     Private Sub MainKey(ByVal h_iKey As Keys)
@@ -112,6 +117,21 @@ Public Class DbTests
         MainKey(Keys.Control Or Keys.A)
         MainKey(Keys.Control Or Keys.B)
         Assert.Equal("select id,qty" & vbCrLf & "from items", txtSQL.Text)
+        Disconnect()
+    End Sub
+
+    ''' <summary>J3/J5/J8: 切断の後、メイン画面の 接続 から接続し直すと、ダイアログが閉じたときに 実行 が使え 終了 は使えない。</summary>
+    <Fact>
+    Public Sub ReconnectFromMainWindowSetsButtons()
+        Dim sMess As String = ConnectDb()
+        Assert.True(ConnectionStatus = 1, sMess)
+        Dim fMain = MyProject.Forms.frmSQLCmdMain
+        CallHandler(fMain, "cmdCon_Click")
+        Assert.False(fMain.cmdExec.Enabled)
+        Dim fCon = MyProject.Forms.frmSQLCmdCon
+        WhenShown(fCon, Sub() FillAndConnect(fCon, "sqlcmd"), Sub() CallHandler(fMain, "cmdCon_Click"))
+        Assert.True(ConnectionStatus = 1, fCon.lblMess.Text)
+        Assert.True(fMain.cmdExec.Enabled And Not fMain.cmdEnd.Enabled)
         Disconnect()
     End Sub
 
