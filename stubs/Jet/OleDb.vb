@@ -123,13 +123,15 @@ Namespace Global.System.Data.OleDb
                 iColMax = h_lstCols.Count
             End If
             For iCol As Integer = 0 To iColMax - 1
+                If h_lstCols IsNot Nothing AndAlso iCol < h_lstCols.Count Then
+                    oTbl.Columns.Add(h_lstCols(iCol).Key, h_lstCols(iCol).Value)
+                    Continue For
+                End If
                 ' schema.ini に型の無い列: 空でない値が全て数値なら Decimal、それ以外は文字列
                 Dim iIdx As Integer = iCol
                 Dim lstVal = h_lstRows.Skip(If(h_bHdr, 1, 0)).Select(Function(r) If(iIdx < r.Length, r(iIdx).Trim, "")).Where(Function(v) v <> "")
                 Dim oType As Type = If(lstVal.Any AndAlso lstVal.All(Function(v) CnvValue(v, GetType(Decimal)) IsNot DBNull.Value), GetType(Decimal), GetType(String))
-                If h_lstCols IsNot Nothing AndAlso iCol < h_lstCols.Count Then
-                    oTbl.Columns.Add(h_lstCols(iCol).Key, h_lstCols(iCol).Value)
-                ElseIf h_bHdr AndAlso h_lstRows.Count > 0 AndAlso iCol < h_lstRows(0).Length AndAlso h_lstRows(0)(iCol).Trim <> "" Then
+                If h_bHdr AndAlso h_lstRows.Count > 0 AndAlso iCol < h_lstRows(0).Length AndAlso h_lstRows(0)(iCol).Trim <> "" Then
                     oTbl.Columns.Add(h_lstRows(0)(iCol).Trim, oType)
                 Else
                     oTbl.Columns.Add("F" & CStr(iCol + 1), oType)
