@@ -148,7 +148,7 @@ Public Class clsConData
 
     ' エクスターナルAPIを宣言(レジストリ関係)
     Public Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Long) As Long
-    Public Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Long, ByVal lpSubKey As String, ByVal ulOptions As Long, ByVal samDesired As Long, ByVal phkResult As Long) As Long
+    Public Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Long, ByVal lpSubKey As String, ByVal ulOptions As Long, ByVal samDesired As Long, ByRef phkResult As Long) As Long
     Public Declare Function RegQueryValueExNULL Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Long, ByVal lpValueName As String, ByVal lpReserved As Long, ByVal lpType As Long, ByVal lpData As Long, ByVal lpcbData As Long) As Long
     Public Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Long, ByVal lpValueName As String, ByVal Reserved As Long, ByVal dwType As Long, ByVal lpData As Object, ByVal cbData As Long) As Long
 
@@ -657,7 +657,7 @@ FUNC_ERR:
         End If
 
         '指定されたスキーマファイルの形状は正確ではあるが、形跡が無い
-        If clsCmnFile.ChkFNFolder(clsCmnFile.CnvFNBaseName(h_sFileName, False)) Then
+        If clsCmnFile.ChkFNFolder(clsCmnFile.CnvFNFolderName(h_sFileName, False)) = False Then
             sErrMess = "指定されたスキーマフォルダが見つかりません。"
             Exit Function
         End If
@@ -1088,7 +1088,7 @@ FUNC_ERR:
                     ' ***   データセットを生成する処理
                     If bFldKata = True Then
                         '   Event loading DataAdapterObject to DataSetObject
-                        oleDapData.Fill(dataSet_ws.Tables(0))
+                        oleDapData.Fill(dataSet_ws.Tables.Add())
                     Else
                         '   Event loading DataAdapterObject to DataSetObject
                         oleDapData.Fill(dataSet_ws)
@@ -1134,7 +1134,7 @@ FUNC_ERR:
                     ' ***   データセットを生成する処理
                     If bFldKata = True Then
                         '   Event loading DataAdapterObject to DataSetObject
-                        odbDapData.Fill(dataSet_ws.Tables(0))
+                        odbDapData.Fill(dataSet_ws.Tables.Add())
                     Else
                         '   Event loading DataAdapterObject to DataSetObject
                         odbDapData.Fill(dataSet_ws)
@@ -1225,10 +1225,13 @@ FUNC_ERR:
             '
             oleDapData = Nothing
             '
+            If odbRedData IsNot Nothing Then odbRedData.Close()
+            odbConData.Close()
             odbConData = Nothing
             odbComData = Nothing
             odbDapData = Nothing
 
+            If sr IsNot Nothing Then sr.Close()
             sr = Nothing
             dataSet_ws = Nothing
             oleRedData = Nothing
@@ -1473,10 +1476,11 @@ FUNC_ERR:
                 g_fldInfo(iCtr).g_sFldType = h_objTbl.Rows(iCtr - 1).Item("DataType").ToString
 
                 ' DataType holds a System.Type, so the text compared is its full name, such as
-                ' System.String. '9' marks the numeric names listed, 'X' the character ones and
-                ' '?' the rest.
+                ' System.String or System.Int32. '9' marks the numeric names listed, 'X' the
+                ' character ones and '?' the rest.
                 Select Case h_objTbl.Rows(iCtr - 1).Item("DataType").ToString.ToUpper
-                    Case "SYSTEM.DECIMAL", "SYSTEM.INTEGER", "SYSTEM.FLOAT", "SYSTEM.LONG", "SYSTEM.SHORT", "SYSTEM.NUMBER"
+                    Case "SYSTEM.DECIMAL", "SYSTEM.INTEGER", "SYSTEM.FLOAT", "SYSTEM.LONG", "SYSTEM.SHORT", "SYSTEM.NUMBER",
+                         "SYSTEM.BYTE", "SYSTEM.INT16", "SYSTEM.INT32", "SYSTEM.INT64", "SYSTEM.SINGLE", "SYSTEM.DOUBLE"
                         g_fldInfo(iCtr).g_sFldTypX = "9"
                     Case "SYSTEM.STRING", "SYSTEM.CHAR"
                         g_fldInfo(iCtr).g_sFldTypX = "X"
@@ -1767,6 +1771,8 @@ FUNC_ERR:
         ' ***   変数定義
         ' ******************************************************************************
         Dim sConStr As String = ""
+        Dim oleConeciton As New OdbcConnection
+        Dim DbCommand As New OdbcCommand
 
         ' ******************************************************************************
         ' ***   処理
@@ -1779,7 +1785,6 @@ FUNC_ERR:
             sConStr = GetConStr(iConMode)
 
             '
-            Dim oleConeciton As New OdbcConnection
             'Parameter to Specify
             oleConeciton.ConnectionString = sConStr   'Specify a channel name
             ' Runs sSqlCommand once as a non-query over an ODBC connection built for the current
@@ -1807,7 +1812,6 @@ FUNC_ERR:
             ' *********************************************************************
             ' コマンドを実行する
             '
-            Dim DbCommand As New OdbcCommand
             'Specify the connection
             DbCommand.Connection = oleConeciton
             'Specify the commandtype
@@ -1842,6 +1846,8 @@ FUNC_ERR:
             ' ******************************************************************************
             ' ***   終了処理
             ' ******************************************************************************
+            DbCommand.Dispose()
+            oleConeciton.Dispose()
 
         End Try
 
@@ -1882,7 +1888,7 @@ FUNC_ERR:
             ElseIf h_sDriver.ToUpper Like "*EXCEL*" Then
                 GetDriverNo_No = 130
 
-            ElseIf h_sDriver.ToUpper Like "*HTML*" Then
+            ElseIf h_sDriver.ToUpper Like "*XML*" Then
                 GetDriverNo_No = 140
 
             ElseIf h_sDriver.ToUpper Like "*ACCESS*" Then
@@ -2000,11 +2006,11 @@ FUNC_ERR:
 
                     'メディアがHTM_-FNTYP
                 Case 170
-                    GetDriverName = "LOKﾃﾞｰﾀ"
+                    GetDriverName = "HTMﾃﾞｰﾀ"
 
                     'メディアがHTM_+FNTYP
                 Case 171
-                    GetDriverName = "LOKﾃﾞｰﾀ(+ﾍｯﾀﾞ)"
+                    GetDriverName = "HTMﾃﾞｰﾀ(+ﾍｯﾀﾞ)"
 
                     'メディアがODBC
                 Case 210
@@ -2077,15 +2083,14 @@ FUNC_ERR:
     Public Function GetSQLModeNo(ByVal h_sSQL As String) As Short
 
         ' Looks for SELECT, INSERT, UPDATE and DELETE anywhere in the uppercased text, including
-        ' inside names or literals, and keeps whichever starts earliest. lLen starts as the text
-        ' length and shrinks to the best position found, so each later keyword must start before
-        ' it. Example: in 'INSERT INTO t SELECT * FROM s', SELECT at 15 sets mode 1, then INSERT
-        ' at 1 is earlier and sets mode 2. A keyword only counts if it starts before the last
-        ' character. When none counts, the result stays 0, which GetSQLModeName maps to its
-        ' generic name. A Nothing argument raises on .Length.
+        ' inside names or literals, and keeps whichever starts earliest. lLen starts at 99999 and
+        ' shrinks to the best position found, so each later keyword must start before it.
+        ' Example: in 'INSERT INTO t SELECT * FROM s', SELECT at 15 sets mode 1, then INSERT at 1
+        ' is earlier and sets mode 2. When none is found, lLen stays 99999 and the result is 9,
+        ' which GetSQLModeName maps to its generic name.
         Dim GetSQLModeNo_No As Short
         '
-        Dim lLen As Integer = h_sSQL.Length
+        Dim lLen As Integer = 99999
         Dim lCtr1 As Integer = InStr(StrConv(h_sSQL, VbStrConv.Uppercase), SQL_CMD_01)
         Dim lCtr2 As Integer = InStr(StrConv(h_sSQL, VbStrConv.Uppercase), SQL_CMD_02)
         Dim lCtr3 As Integer = InStr(StrConv(h_sSQL, VbStrConv.Uppercase), SQL_CMD_03)
@@ -2217,7 +2222,7 @@ FUNC_ERR:
         Dim regKEY As RegistryKey = Registry.LocalMachine
         Dim regVAL As String = ""
 
-        regKEY = regKEY.OpenSubKey(sKeyName)
+        regKEY = regKEY.OpenSubKey(sKeyName, True)
         regVAL = regKEY.GetValue(sValueName)
 
         regVAL = regVAL & "," & h_sExt.ToLower
@@ -2242,7 +2247,7 @@ FUNC_ERR:
         Dim regKEY As RegistryKey = Registry.LocalMachine
         Dim regVAL As String = "!txt,csv,tab,asc,tmp,htm,html"
 
-        regKEY = regKEY.OpenSubKey(sKeyName)
+        regKEY = regKEY.OpenSubKey(sKeyName, True)
         regKEY.SetValue(sValueName, regVAL)
 
         regKEY.Close()
@@ -2286,6 +2291,8 @@ FUNC_ERR:
                                 ByVal h_sToFile As String, _
                                 ByVal h_iBfSize As Integer, _
                        Optional ByRef h_sMess As String = "") As Boolean
+        Dim stFrom As FileStream = Nothing
+        Dim stToFile As FileStream = Nothing
 
         Try
             ' Visual Basic array bounds are upper bounds, so work and addd hold h_iBfSize + 1
@@ -2297,8 +2304,6 @@ FUNC_ERR:
             ' chunk.
             Dim addc(2) As Byte
             Dim codelen As Integer
-            Dim stFrom As FileStream
-            Dim stToFile As FileStream
 
             ' ファイルを開く
             stFrom = New FileStream(h_sFmFile, FileMode.Open, FileAccess.Read)
@@ -2386,6 +2391,8 @@ FUNC_ERR:
             sErrMess = "clsConData.CnvInsCrlf() でエラーが発生しました。" & vbCrLf & _
                     (Err.Description) & vbCrLf & vbCrLf & _
                     "Err:" & CStr(Err.Number) & "   " & CStr(Err.Erl) & "行目 /" & Err.Source
+            If stFrom IsNot Nothing Then stFrom.Close()
+            If stToFile IsNot Nothing Then stToFile.Close()
 
         Finally
             ' ***   ***

@@ -260,7 +260,7 @@ Public Class clsExpData
             ElseIf clsCmnFile.CnvFNFullPathName(h_sFileName, False) = "" Then
                 sErrMess = "指定されたエクスポートファイルが不正です。"
                 Exit Function
-            ElseIf clsCmnFile.ChkFNFolder(clsCmnFile.CnvFNBaseName(h_sFileName, False)) = True Then
+            ElseIf clsCmnFile.ChkFNFolder(clsCmnFile.CnvFNFolderName(h_sFileName, False)) = False Then
                 sErrMess = "指定されたエクスポートフォルダが見つかりません。"
                 Exit Function
             ElseIf clsCmnFile.ChkFNFile(h_sFileName) = True Then
@@ -381,10 +381,10 @@ Public Class clsExpData
         '
         If bZerSet = True And h_iByte > 0 Then
             ' Val drops leading zeros and any text after the number, then zeros fill up to h_iByte
-            ' characters: "42" with width 5 gives "00042", and a null read as 0 gives "00000". A
-            ' value longer than h_iByte makes the Space count negative, which raises an error that
-            ' fails the whole export.
-            CnvFldNum = Space(h_iByte - Val(CnvFldNum).ToString.Length).Replace(" ", "0") & Val(CnvFldNum).ToString
+            ' characters after the sign: "42" with width 5 gives "00042", "-42" gives "-0042", and
+            ' a null read as 0 gives "00000". A value longer than h_iByte makes the Space count
+            ' negative, which raises an error that fails the whole export.
+            CnvFldNum = IIf(Val(CnvFldNum) < 0, "-", "") & Space(h_iByte - Val(CnvFldNum).ToString.Length).Replace(" ", "0") & Math.Abs(Val(CnvFldNum)).ToString
         End If
         '
         If bZerCut = True And h_iByte > 0 Then
@@ -624,6 +624,9 @@ Public Class clsExpData
             sErrMess = "clsExpData.PutExpXls() でエラーが発生しました。" & vbNewLine _
                      & Err.Description & vbNewLine & vbNewLine _
                      & "Err:" & Err.Number & "   " & Err.Erl & "行目 /" & Err.Source
+            ' 隠れた Excel を残さない (保存していないブックは警告なしで閉じる)
+            If oExcel IsNot Nothing Then oExcel.Quit()
+            Call ClrObject(oExcel)
         Finally
         End Try
     End Function
@@ -696,6 +699,7 @@ Public Class clsExpData
                 '
                 sSBl.Append(vbNewLine)
                 '
+                If bStpFlg = True Then Exit For
             Next
             '
             sExpTxt = New StreamWriter(sExpFile, False, System.Text.Encoding.GetEncoding(ECD_STR))

@@ -78,6 +78,11 @@ Public Class DbTests
         Assert.Equal("items", g_sTblName)
         Assert.Equal({"id", "name", "qty"}, Enumerable.Range(1, 3).Select(Function(i) g_clsConData.g_fldInfo(i).g_sFldName).ToArray)
         Assert.Equal(g_clsConData.g_fldInfo(1).g_iFldSizN + g_clsConData.g_fldInfo(2).g_iFldSizN + g_clsConData.g_fldInfo(3).g_iFldSizN, CInt(g_RecSze))
+        ' 項目の型指定モード (ptyFldKata) でも表に読み込む
+        g_clsConData.ptyFldKata = True
+        sMess = RunSql("select * from items")
+        g_clsConData.ptyFldKata = False
+        Assert.Equal("3行 が選択されました。", sMess)
 
         Assert.StartsWith("1行 が正常に追加されました。", RunSql("INSERT INTO items VALUES (4, 'cap', 1)"))
         Assert.StartsWith("2行 が正常に更新されました。", RunSql("UPDATE items SET qty = 0 WHERE id > 2"))
@@ -135,11 +140,12 @@ Public Class DbTests
         Disconnect()
     End Sub
 
-    ''' <summary>J9 フィルタ, J10 ソート, J12 出力 (CSV/TXT/SQL): 画面どおりの行が既定のオプションで出る。</summary>
+    ''' <summary>J9 フィルタ, J10 ソート, J12 出力 (CSV/TXT/SQL): 画面どおりの行が既定のオプションで出る (数値の列は数値、負の数も)。</summary>
     <Fact>
     Public Sub FilterSortAndExportFollowTheGrid()
         Dim sMess As String = ConnectDb()
         Assert.True(ConnectionStatus = 1, sMess)
+        RunSql("UPDATE items SET id = -2 WHERE id = 2")
         RunSql("select * from items")
         Dim fData = MyProject.Forms.frmSQLCmdData
         Dim fFil = MyProject.Forms.frmSQLCmdFilter
@@ -158,7 +164,7 @@ Public Class DbTests
             Assert.StartsWith("データソートに失敗しました。", fSrt.lblMess.Text)
             fSrt.txtSQL.Text = "qty"
             CallHandler(fSrt, "cmdExec_Click")
-            Assert.Equal({"3|nib|7", "2|ink|12"}, CType(fData.grdData.DataSource, Data.DataView).Cast(Of Data.DataRowView).Select(Function(r) String.Join("|", r.Row.ItemArray)).ToArray)
+            Assert.Equal({"3|nib|7", "-2|ink|12"}, CType(fData.grdData.DataSource, Data.DataView).Cast(Of Data.DataRowView).Select(Function(r) String.Join("|", r.Row.ItemArray)).ToArray)
 
             Dim fExp = MyProject.Forms.frmSQLCmdExp
             fExp.Show()
@@ -171,17 +177,17 @@ Public Class DbTests
             fExp.txtExpFile.Text = Path.Combine(sDir, "out.csv")
             CallHandler(fExp, "cmdExp_Click")
             Assert.StartsWith("2件のデータを出力しました。", fExp.lblMess.Text)
-            Assert.Equal({"""id"",""name"",""qty""", """3"",""nib"",""7""", """2"",""ink"",""12"""},
+            Assert.Equal({"""id"",""name"",""qty""", "         3,""nib"",         7", "        -2,""ink"",        12"},
                          File.ReadAllLines(Path.Combine(sDir, "out.csv"), SJIS))
             CallHandler(fExp, "cmdExp_Click")
             Assert.Equal("出力先ファイルが既に存在します。", fExp.lblMess.Text)
 
             fExp.rdoExpDat.Checked = True
             CallHandler(fExp, "cmdExp_Click")
-            Assert.Equal("3nib72ink12", File.ReadAllText(Path.Combine(sDir, "out.txt"), SJIS))
+            Assert.Equal("0000000003nib0000000007-000000002ink0000000012", File.ReadAllText(Path.Combine(sDir, "out.txt"), SJIS))
             fExp.rdoExpIns.Checked = True
             CallHandler(fExp, "cmdExp_Click")
-            Assert.Equal({"INSERT INTO items (id,name,qty)  VALUES ('3','nib','7');", "INSERT INTO items (id,name,qty)  VALUES ('2','ink','12');"},
+            Assert.Equal({"INSERT INTO items (id,name,qty)  VALUES (3,'nib',7);", "INSERT INTO items (id,name,qty)  VALUES (-2,'ink',12);"},
                          File.ReadAllLines(Path.Combine(sDir, "out.sql"), SJIS))
             CallHandler(fExp, "cmdEnd_Click")
         Finally
