@@ -28,7 +28,7 @@ Public Class frmSQLCmdCon
         ' The list entries have the form "source:driver", e.g. "Sales:Drv" gives ParamDsn "Sales"
         ' and ParamDriver "Drv". With no colon, the driver falls back to the source name.
         ParamDsn = Trim(Split(cmbDb.Text, ":")(0))
-        ParamDriver = IIf(InStr(cmbDb.Text, ":") > 0, Trim(Split(cmbDb.Text, ":")(1)), ParamDsn)
+        ParamDriver = If(InStr(cmbDb.Text, ":") > 0, Trim(Split(cmbDb.Text, ":")(1)), ParamDsn)
         g_sPraUid = Trim(txtUser.Text)
         ParamPassword = Trim(txtPass.Text)
         ' This is -1 when no file type is selected.
@@ -138,11 +138,11 @@ Public Class frmSQLCmdCon
                     iCNT += 1
                     cmbDb.Items.Add(New ListItemData(ConStr, iCNT))
                 Loop
-                If retcode <> 100 Then SetInit = True
+                If retcode = 100 Then SetInit = True
             End If
             retcode = SQLFreeEnv(henv)
 
-            cmbDb.Text = cmbDb.Items.Item(0).ToString
+            If cmbDb.Items.Count > 0 Then cmbDb.Text = cmbDb.Items.Item(0).ToString
             GetConList(My.Application.Info.DirectoryPath & "\lstSQLCommander.CON.txt", "")
 
             ' A filled file name opens on the file tab. Otherwise the database tab is shown.

@@ -116,10 +116,9 @@ Public Class frmSQLCmdData
                 frmSQLCmdFilter.Text = My.Application.Info.ProductName & " Ver" & My.Application.Info.Version.ToString() & " /データフィルタ"
                 frmSQLCmdFilter.lblMess.Text = ""
                 frmSQLCmdFilter.ShowDialog()
-            End If
 
-            '追加フィルタ
-            If e.Shift = True Then
+                '追加フィルタ
+            ElseIf e.Shift = True Then
                 ' Here the add mode differs from Ctrl+F only in the title text.
                 frmSQLCmdFilter.Text = My.Application.Info.ProductName & " Ver" & My.Application.Info.Version.ToString() & " /データフィルタ(追加モード)"
                 frmSQLCmdFilter.lblMess.Text = ""
@@ -135,10 +134,9 @@ Public Class frmSQLCmdData
                 frmSQLCmdSort.Text = My.Application.Info.ProductName & " Ver" & My.Application.Info.Version.ToString() & " /データソート"
                 frmSQLCmdSort.lblMess.Text = ""
                 frmSQLCmdSort.ShowDialog()
-            End If
 
-            '追加ソート
-            If e.Shift = True Then
+                '追加ソート
+            ElseIf e.Shift = True Then
                 frmSQLCmdSort.Text = My.Application.Info.ProductName & " Ver" & My.Application.Info.Version.ToString() & " /データソート(追加モード)"
                 frmSQLCmdSort.lblMess.Text = ""
                 frmSQLCmdSort.ShowDialog()
@@ -206,8 +204,8 @@ Public Class frmSQLCmdData
         CellType = r_sTypStr
         r_sCelStr = r_sCelStr & Space(1) & r_sTypStr & "(" & Format(g_clsConData.g_fldInfo(eventArgs.ColumnIndex + 1).g_iFldSizN, "##000") & ")"
         r_sCelStr = r_sCelStr & Space(5) & grdData.CurrentCell.Value
-        CellData = grdData.CurrentCell.Value.ToString
-        r_sCelStr = r_sCelStr & Space(1) & "[" & CnvHexData(grdData.CurrentCell.Value.ToString, " ") & "]"
+        CellData = Convert.ToString(grdData.CurrentCell.Value)
+        r_sCelStr = r_sCelStr & Space(1) & "[" & CnvHexData(Convert.ToString(grdData.CurrentCell.Value), " ") & "]"
 
         'テキストボックス更新
         txtMess.Text = r_sCelStr

@@ -15,7 +15,7 @@ Public Class frmSQLCmdExp
 
     Private Sub cmdExp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExp.Click
         ' Any runtime error jumps to L1, so the caption, stop flag and group boxes are restored on
-        ' every path.
+        ' every path, and L1 shows the error.
         On Error GoTo L1
         ' The export button also serves as the stop button. While its caption reads "中止", a click
         ' only raises the stop flag and returns, and L1 is left to the run already in progress.
@@ -31,8 +31,8 @@ Public Class frmSQLCmdExp
             GoTo L1
         End If
 
+        ' PutExpMain leaves its own message in lblMess when it returns False.
         If PutExpMain() = False Then
-            lblMess.Text = g_clsExpData.ptyErrMess
             GoTo L1
         End If
 
@@ -45,6 +45,7 @@ Public Class frmSQLCmdExp
 ' This is the common exit for success, stop, validation failure and error. cmdExp itself is never
 ' disabled here; only its caption is reset.
 L1:
+        If Err.Number <> 0 Then lblMess.Text = "データ出力に失敗しました。 /" & Err.Description
         cmdExp.Text = "出力"
         g_clsExpData.ptyStpFlg = False
         cmdEnd.Enabled = True
@@ -194,7 +195,7 @@ L1:
         If UseLinqSql = True Then
 
             ' CopyToDataTable throws when LinqRows has no rows. The caller's On Error then sends
-            ' that case to L1.
+            ' that case to L1, which shows the error.
             addDataTable = LinqRows.CopyToDataTable()
 
             addDataView = New System.Data.DataView(addDataTable)
@@ -210,9 +211,9 @@ L1:
         addDataView.RowFilter = g_sFilter
         addDataView.Sort = g_sSorter
 
-        ' This return happens before Clear. The caller then shows whatever ptyErrMess already
-        ' held, and L1 re-enables the groups disabled above.
+        ' With no row to write, nothing is exported; L1 re-enables the groups disabled above.
         If addDataView.Count = 0 Then
+            lblMess.Text = "出力するデータがありません。"
             Exit Function
         End If
 

@@ -123,9 +123,9 @@ Friend Class frmSQLCmdFilter
             If Trim(txtSQL.Text) <> "" Then
                 sSce &= vbCrLf & " And "
             End If
-            ' Quotes the value only for cell type "X". For example, NAME, X, ABC gives NAME =
-            ' 'ABC', and another type gives NAME = 12.
-            sSce &= CellField & " = " & IIf(CellType = "X", "'", "") & CellData & IIf(CellType = "X", "'", "")
+            ' Quotes the value only for cell type "X", with its quotes doubled. For example, NAME,
+            ' X, O'K gives NAME = 'O''K', and another type gives NAME = 12.
+            sSce &= CellField & " = " & IIf(CellType = "X", "'", "") & Replace(CellData, "'", "''") & IIf(CellType = "X", "'", "")
 
 			txtSQL.Text = txtSQL.Text & sSce
 			txtSQL.SelectionStart = txtSQL.Text.Length

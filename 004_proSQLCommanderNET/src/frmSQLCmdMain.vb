@@ -151,7 +151,7 @@ Public Class frmSQLCmdMain
                 End If
 
                 If Not g_clsConData.ExeOdbcCmd() Then
-                    lblMess.Text = "ＳＱＬ発行に失敗しました。-Insert /" & g_clsConData.ptyErrMess
+                    lblMess.Text = "ＳＱＬ発行に失敗しました。 /" & g_clsConData.ptyErrMess
                     Exit Sub
                 End If
                 lblMess.Text = g_clsConData.ptyRecordCount & "行 が正常に" & g_clsConData.GetSQLModeName(g_clsConData.GetSQLModeNo(sSQL)) & "されました。" & " /" & Err.Number & IIf(ErrorToString() = "", "", "：") & ErrorToString()

@@ -183,9 +183,9 @@ Module modSQLCmd
         g_clsLnqData = New LinqData                 'Linq条件作成クラス
 
         '       起動パラメータに寄るコンソールスキップ
-        Dim sComp As String = VB.Trim(VB.Command)           'コマンドライン
-        ' The whole trimmed command line is taken as one path. It fills the connect form only when
-        ' Dir finds the file.
+        Dim sComp As String = Replace(VB.Trim(VB.Command), """", "")   'コマンドライン (空白を含むパスの引用符は外す)
+        ' The whole trimmed command line, without quotes, is taken as one path. It fills the
+        ' connect form only when Dir finds the file.
         If sComp <> "" And Dir(sComp) <> "" Then
             frmSQLCmdCon.txtFile.Text = sComp
         End If
@@ -502,7 +502,9 @@ L2:
         Dim w_att() As String   '属性情報
 
         ' The search is case-insensitive, but the name keeps its original casing. "FROM" must be
-        ' followed by a space, because a line break after it is not recognised.
+        ' followed by a space, because a line break after it is not recognised. Without it the
+        ' name is "[TABLE]".
+        If InStr(h_sSQL.ToUpper, "FROM ") = 0 Then Return "[TABLE]"
         w_temp = Mid(h_sSQL, InStr(h_sSQL.ToUpper, "FROM ") + 5).Trim   'SQL文からテーブル名以降の文字列切り出し
         w_att = Split(w_temp, " ")
 
@@ -809,13 +811,12 @@ L0:
 
         For i = 0 To frmSQLCmdCon.cmbDb.Items.Count - 1
             w_temp = StrConv(h_sODBC, VB.vbUpperCase)
-            ' The brackets kept around the stored name become Like wildcards, and both sides are
-            ' upper-cased. "<DB1>" becomes "*DB1*", which matches any item whose value contains
-            ' DB1, such as "DB1" or "TESTDB10". The first item in the list that matches wins.
-            w_temp = Replace(w_temp, "<", "*")
-            w_temp = Replace(w_temp, ">", "*")
+            ' The brackets kept around the stored name are dropped, and both sides are
+            ' upper-cased. "<DB1:drv>" matches only the item "DB1:drv", not "TESTDB10:drv".
+            w_temp = Replace(w_temp, "<", "")
+            w_temp = Replace(w_temp, ">", "")
             w_temp1 = "" & StrConv(CType(frmSQLCmdCon.cmbDb.Items(i), ListItemData).Value, vbUpperCase) & ""
-            If w_temp1 Like w_temp Then
+            If w_temp1 = w_temp Then
                 frmSQLCmdCon.cmbDb.Text = CType(frmSQLCmdCon.cmbDb.Items(i), ListItemData).Value
                 Exit For
             End If
@@ -1158,12 +1159,13 @@ L0:
                     '           改行もしくはコメント
                     w_sRtn = w_sRtn & IIf(iFmx = 1, "", vbNewLine) & SQL_COMENT & w_Lin(iFmx - 1)         'コメントの組込
                 Else
-                    ' In mode 2 only lines starting with "--" are kept, with exactly the
-                    ' SQL_COMENT length removed. Lines without the prefix are left out of the
-                    ' result.
+                    ' In mode 2 lines starting with "--" lose exactly the SQL_COMENT length.
+                    ' Lines without the prefix are kept as they are.
                     If w_Lin(iFmx - 1) Like "--*" Then
                         '           改行の後に活かすもの
                         w_sRtn = w_sRtn & IIf(iFmx = 1, "", vbNewLine) & Mid(w_Lin(iFmx - 1), SQL_COMENT.Length + 1)       'コメントの削除
+                    Else
+                        w_sRtn = w_sRtn & IIf(iFmx = 1, "", vbNewLine) & w_Lin(iFmx - 1)
                     End If
                 End If
             End If
@@ -1188,9 +1190,9 @@ L0:
         Dim w_sRtn As String = ""   'HEX文字列
         For iFmx = 1 To Len(h_sData)
             ' Each character becomes its UTF-16 code in hexadecimal, padded on the left and cut to
-            ' the last 4 digits, joined with h_sTab. Example: "AB" gives "0041 0042", and "あ"
-            ' gives "3042".
-            w_sRtn = w_sRtn & IIf(iFmx = 1, "", h_sTab) & Right("00" & Hex(AscW(Mid(h_sData, iFmx, 1))), 4)
+            ' the last 4 digits, joined with h_sTab. Example: "AB" gives "0041 0042", a tab
+            ' "0009", and "あ" gives "3042".
+            w_sRtn = w_sRtn & IIf(iFmx = 1, "", h_sTab) & Right("000" & Hex(AscW(Mid(h_sData, iFmx, 1))), 4)
         Next
 
         Return w_sRtn
@@ -1353,13 +1355,13 @@ L0:
     Public Function LinqFrom(ByVal h_sLinqSQL As String,
                 ByVal h_dDataSet As DataSet,
                     ByRef h_oLinqSet As System.Data.EnumerableRowCollection(Of System.Data.DataRow)) As Boolean
+        Dim sErrorMessages As String = ""
         Try
             'get a new Vb compiler  
             Dim objVbComplier As System.CodeDom.Compiler.CodeDomProvider = New Microsoft.VisualBasic.VBCodeProvider
             'set up our parameters  
             Dim options As New System.CodeDom.Compiler.CompilerParameters
             Dim objVBCodeProvider As New Microsoft.VisualBasic.VBCodeProvider
-            Dim sErrorMessages As String = ""
 
             With options
                 .GenerateExecutable = True    'compile out as an exe  
@@ -1371,10 +1373,12 @@ L0:
             Dim sCode As New System.Text.StringBuilder
 
             sCode.AppendLine("Imports System")
+            sCode.AppendLine("Imports System.Data")      'DataRow の LINQ (EnumerableRowCollectionExtensions)
             sCode.AppendLine("Module modLinqCmd")
             sCode.AppendLine("Public Function GetFromLnq(ByVal h_sLinqSQL As String, ByRef h_oLinqSet As System.Data.EnumerableRowCollection(Of System.Data.DataRow)) As Boolean")
             ' The text is pasted as the right-hand side of one assignment line. It must be a
-            ' single-line VB expression that gives EnumerableRowCollection(Of DataRow).
+            ' single-line VB expression that gives EnumerableRowCollection(Of DataRow); it may
+            ' query the rows handed in as h_oLinqSet.
             sCode.AppendLine("h_oLinqSet = " + h_sLinqSQL)
             sCode.AppendLine("GetFromLnq = True")
             sCode.AppendLine("End Function")
@@ -1389,6 +1393,9 @@ L0:
             comp_parameters.ReferencedAssemblies.Add("Microsoft.VisualBasic.dll")
             comp_parameters.ReferencedAssemblies.Add("System.dll")
             comp_parameters.ReferencedAssemblies.Add("System.Drawing.dll")
+            comp_parameters.ReferencedAssemblies.Add("System.Data.dll")
+            comp_parameters.ReferencedAssemblies.Add("System.Core.dll")
+            comp_parameters.ReferencedAssemblies.Add("System.Data.DataSetExtensions.dll")
 
             ' With GenerateInMemory False, the compiled assembly is written as test.exe on the
             ' user's desktop and overwrites that file on each call.
@@ -1401,14 +1408,19 @@ L0:
                 sErrorMessages += s & Environment.NewLine
             Next
 
+            'コンパイルエラーのときは、前回の test.exe を読まずに出力を表示する
+            If cr.Errors.HasErrors Then Throw New InvalidOperationException("コンパイルに失敗しました。")
+
             '実行
             Dim asm As System.Reflection.Assembly = cr.CompiledAssembly
-            ' The generated module is named modLinqCmd, and its function is GetFromLnq.
-            Dim t As Type = asm.GetType("modLinqCmd.GetFromLnq")
-            Dim obj As Object = Activator.CreateInstance(t)
+            ' The generated module is named modLinqCmd, and its function is GetFromLnq. A module's
+            ' function is Shared, so it is invoked without an instance; h_oLinqSet comes back ByRef.
+            Dim t As Type = asm.GetType("modLinqCmd")
+            Dim oArgs() As Object = {h_sLinqSQL, h_oLinqSet}
             Dim result As String = CType(t.InvokeMember("GetFromLnq",
-                                    Reflection.BindingFlags.InvokeMethod,
-                                    Nothing, obj, New Object() {h_oLinqSet}), String)
+                                    Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static,
+                                    Nothing, Nothing, oArgs), String)
+            h_oLinqSet = oArgs(1)
 
             If cr.Errors.Count > 0 Then
 
@@ -1419,8 +1431,11 @@ L0:
 
             End If
 
-        Catch ex As Exception
+            Return CBool(result)
 
+        Catch ex As Exception
+            'コンパイル・実行の失敗は、コンパイラの出力と共に表示する
+            MsgBox(sErrorMessages & ex.Message, MsgBoxStyle.Exclamation, "LinqFrom")
         End Try
 
 

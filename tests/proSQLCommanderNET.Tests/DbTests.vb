@@ -122,6 +122,11 @@ Public Class DbTests
         MainKey(Keys.Control Or Keys.A)
         MainKey(Keys.Control Or Keys.B)
         Assert.Equal("select id,qty" & vbCrLf & "from items", txtSQL.Text)
+        ' コメントでない行は、コメントを外すときもそのまま残る
+        txtSQL.Text = "--select id" & vbLf & "from items"
+        MainKey(Keys.Control Or Keys.A)
+        MainKey(Keys.Control Or Keys.B)
+        Assert.Equal("select id" & vbCrLf & "from items", txtSQL.Text)
         Disconnect()
     End Sub
 
@@ -196,23 +201,44 @@ Public Class DbTests
         End Try
     End Sub
 
-    ''' <summary>J11 LINQ: where の問合せで行を絞り、構文誤りは (行:桁) ERR: のメッセージ。</summary>
+    ''' <summary>J11 LINQ: where の問合せで行を絞り、構文誤りは (行:桁) ERR: のメッセージ。
+    ''' J12: LINQ の結果がフィルタで無くなったとき、LINQ が失敗したときの出力はその旨を表示する。</summary>
     <Fact>
     Public Sub LinqQueryFiltersGrid()
         Dim sMess As String = ConnectDb()
         Assert.True(ConnectionStatus = 1, sMess)
         RunSql("select * from items")
         Dim fLnq = MyProject.Forms.frmSQLCmdLinq
+        Dim fExp = MyProject.Forms.frmSQLCmdExp
+        Dim sDir As String = NewWorkDir()
         Try
+            MyProject.Forms.frmSQLCmdFilter.txtSQL.Text = "qty > 5"
+            CallHandler(MyProject.Forms.frmSQLCmdFilter, "cmdExec_Click")
             fLnq.txtSQL.Text = "from r in @DATA where (int)r[""qty""] > 5 and (string)r[""name""] = ""nib"" select r"
             CallHandler(fLnq, "cmdExec_Click")
             Assert.Equal("1件のデータがＬＩＮＱ抽出されました。", fLnq.lblMess.Text)
             Assert.True(UseLinqSql)
             Assert.Equal({"3|nib|7"}, RowsText(LinqRows.CopyToDataTable))
+            fExp.Show()
+            fExp.txtExpFile.Text = Path.Combine(sDir, "out1.csv")
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.StartsWith("1件のデータを出力しました。", fExp.lblMess.Text)
+
+            fLnq.txtSQL.Text = "from r in @DATA where (int)r[""qty""] < 6 select r"
+            CallHandler(fLnq, "cmdExec_Click")
+            Assert.Equal("ＬＩＮＱ抽出されたデータはありませんでした。", fLnq.lblMess.Text)
+            fExp.txtExpFile.Text = Path.Combine(sDir, "out2.csv")
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.Equal("出力するデータがありません。", fExp.lblMess.Text)
 
             fLnq.txtSQL.Text = "from r in @DATA wher r select r"
             CallHandler(fLnq, "cmdExec_Click")
             Assert.Matches("^\(001:0\d\d\) ERR:", fLnq.lblMess.Text)
+            fExp.txtExpFile.Text = Path.Combine(sDir, "out3.csv")
+            CallHandler(fExp, "cmdExp_Click")
+            Assert.StartsWith("データ出力に失敗しました。", fExp.lblMess.Text)
+            Assert.False(File.Exists(Path.Combine(sDir, "out2.csv")) Or File.Exists(Path.Combine(sDir, "out3.csv")))
+            CallHandler(fExp, "cmdEnd_Click")
         Finally
             MyProject.Forms.frmSQLCmdData.Close()
             Disconnect()

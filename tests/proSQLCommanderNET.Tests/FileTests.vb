@@ -126,7 +126,7 @@ Public Class FileTests
         MyProject.Forms.frmSQLCmdCon.Hide()
     End Sub
 
-    ''' <summary>CSV: 見出しあり (121) と なし (120, F1..)、TOP / WHERE / ORDER BY (数値だけの列は数値の順)。</summary>
+    ''' <summary>CSV: 見出しあり (121) と なし (120, F1..)、TOP / WHERE / ORDER BY (数値だけの列は数値の順)。DB 選択が空でも接続する。</summary>
     <Fact>
     Public Sub CsvFilesConnectWithAndWithoutHeader()
         Dim sDir As String = NewWorkDir()
@@ -141,7 +141,7 @@ Public Class FileTests
             Assert.Equal({"5", "7", "12"}, RowsText(ResultDataSet.Tables(0)))
             Disconnect()
 
-            sMess = ConnectFile(2, sCsv)
+            sMess = ConnectFile(2, sCsv, h_bNoDsn:=True)
             Assert.True(ConnectionStatus = 1, sMess)
             Assert.Equal("4行 が選択されました。", RunSql("select * from @FILE"))
             Assert.Equal({"F1", "F2", "F3"}, ResultDataSet.Tables(0).Columns.Cast(Of Data.DataColumn).Select(Function(c) c.ColumnName).ToArray)

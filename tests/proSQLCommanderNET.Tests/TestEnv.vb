@@ -69,9 +69,10 @@ Public Module TestEnv
         Return MyProject.Forms.frmSQLCmdCon
     End Function
 
-    ''' <summary>接続ダイアログのファイルタブで接続する (接続ボタン)。ダイアログの文言を返す。</summary>
-    Public Function ConnectFile(ByVal h_iType As Integer, ByVal h_sFile As String, Optional ByVal h_sCopy As String = "") As String
+    ''' <summary>接続ダイアログのファイルタブで接続する (接続ボタン)。ダイアログの文言を返す。h_bNoDsn: DB 選択が空 (データソースなし)。</summary>
+    Public Function ConnectFile(ByVal h_iType As Integer, ByVal h_sFile As String, Optional ByVal h_sCopy As String = "", Optional ByVal h_bNoDsn As Boolean = False) As String
         Dim fCon = OpenConDialog()
+        If h_bNoDsn Then fCon.cmbDb.SelectedIndex = -1
         fCon.TabCtrl.SelectedIndex = 1
         fCon.txtFile.Text = h_sFile
         fCon.cmbFle.SelectedIndex = h_iType
