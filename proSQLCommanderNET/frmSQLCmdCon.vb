@@ -59,9 +59,9 @@ Public Class frmSQLCmdCon
         If g_iConMode = 0 Then
             ' Database mode records the chosen source in the connection list. File mode records
             ' the data file with its copybook.
-            UpdConList(My.Application.Info.DirectoryPath & "\lstSQLCommander.CON.txt", "1")
+            UpdConList(My.Application.Info.DirectoryPath & "\" & CON_LST_FILE, "1")
         Else
-            UpdCpyList(My.Application.Info.DirectoryPath & "\lstSQLCommander.CPY.txt" _
+            UpdCpyList(My.Application.Info.DirectoryPath & "\" & CPY_LST_FILE _
                        , ParamFileName, ParamCopybookFile)
         End If
 
@@ -117,9 +117,8 @@ Public Class frmSQLCmdCon
         If retcode < 0 Then
             MsgBox("HENV の取得に失敗しました！")
         Else
-            ' &H2 is SQL_FETCH_FIRST, which restarts the enumeration. Later calls use &H1,
-            ' SQL_FETCH_NEXT.
-            retcode = SQLDataSourcesA(henv, &H2, Drivers.Value, _
+            ' SQL_FETCH_FIRST restarts the enumeration. Later calls use SQL_FETCH_NEXT.
+            retcode = SQLDataSourcesA(henv, SQL_FETCH_FIRST, Drivers.Value, _
              256, bufferlen, Descrive.Value, 256, descrlen)
             If retcode < 0 Then
                 MsgBox("SQLDataSourcesA()の呼び出しでエラー！")
@@ -130,20 +129,20 @@ Public Class frmSQLCmdCon
                 iCNT += 1
                 cmbDb.Items.Add(New ListItemData(ConStr, iCNT))
                 Do While retcode >= 0
-                    retcode = SQLDataSourcesA(henv, &H1, Drivers.Value, _
+                    retcode = SQLDataSourcesA(henv, SQL_FETCH_NEXT, Drivers.Value, _
                      256, bufferlen, Descrive.Value, 256, descrlen)
-                    ' 100 is SQL_NO_DATA, meaning the list is exhausted. It is not an error.
-                    If retcode = 100 Then Exit Do
+                    ' SQL_NO_DATA_FOUND means the list is exhausted. It is not an error.
+                    If retcode = SQL_NO_DATA_FOUND Then Exit Do
                     ConStr = Mid(Drivers.Value, 1, bufferlen) & ":" & Mid(Descrive.Value, 1, descrlen)
                     iCNT += 1
                     cmbDb.Items.Add(New ListItemData(ConStr, iCNT))
                 Loop
-                If retcode = 100 Then SetInit = True
+                If retcode = SQL_NO_DATA_FOUND Then SetInit = True
             End If
             retcode = SQLFreeEnv(henv)
 
             If cmbDb.Items.Count > 0 Then cmbDb.Text = cmbDb.Items.Item(0).ToString
-            GetConList(My.Application.Info.DirectoryPath & "\lstSQLCommander.CON.txt", "")
+            GetConList(My.Application.Info.DirectoryPath & "\" & CON_LST_FILE, "")
 
             ' A filled file name opens on the file tab. Otherwise the database tab is shown.
             If Trim(txtFile.Text) <> "" Then
@@ -185,9 +184,7 @@ Public Class frmSQLCmdCon
             ' Text after the last backslash. With no backslash, InStrRev gives 0 and the whole
             ' text is kept.
             .FileName = Mid(txtFile.Text, InStrRev(txtFile.Text, "\") + 1)
-            .Filter = "データファイル (*.tsv;*.txt;*.dat;*.dta;*.sam;*.csv;*.xls;*.xml;*.htm;*.html)|" _
-                & "*.tsv;*.txt;*.dat;*.dta;*.sam;*.csv;*.xls;*.xml;*.htm;*.html|" _
-                & "全てのファイル (*.*)|*.*"
+            .Filter = INP_FILTER
             .FilterIndex = 1
             .RestoreDirectory = False
             .CheckFileExists = True
@@ -231,9 +228,7 @@ L0:
             Else
                 .FileName = g_clsCmnFile.CnvFNFileName(txtCopy.Text, False)
             End If
-            .Filter = "コピー句ファイル (*.cob;*.cbl)|" _
-                & "*.cob;*.cbl|" _
-                & "全てのファイル (*.*)|*.*"
+            .Filter = CPY_FILTER
             .FilterIndex = 1
             .RestoreDirectory = False
             .CheckFileExists = True
@@ -259,7 +254,7 @@ L0:
 
         ' Without a saved entry for this source, the old user name and password are cleared so
         ' they do not carry over.
-        If Not GetConList(My.Application.Info.DirectoryPath & "\lstSQLCommander.CON.txt", sConStr) Then
+        If Not GetConList(My.Application.Info.DirectoryPath & "\" & CON_LST_FILE, sConStr) Then
             txtUser.Text = ""
             txtPass.Text = ""
         End If
@@ -272,7 +267,7 @@ L0:
 
         ' A data file found in the copybook list restores its copybook and file type. Any other
         ' file clears the copybook.
-        If GetCpyList(My.Application.Info.DirectoryPath & "\lstSQLCommander.CPY.txt" _
+        If GetCpyList(My.Application.Info.DirectoryPath & "\" & CPY_LST_FILE _
                       , txtFile.Text, sCopy) Then
             txtCopy.Text = sCopy
             ' ファイルの種類を合わせます。

@@ -456,11 +456,7 @@ L1:
             CDlgSave.FileName = ""
         End If
 
-        CDlgSave.Filter = _
-            "データファイル (*.txt;*.xls;*.sql;*.ini;*.cob)|" + _
-            "*.txt;*.xls;*.sql;*.ini;*.cob|" + _
-            "全てのファイル (*.*)|" + _
-            "*.*"
+        CDlgSave.Filter = OUT_FILTER
 
         CDlgSave.FilterIndex = 1
         CDlgSave.RestoreDirectory = False

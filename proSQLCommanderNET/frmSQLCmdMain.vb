@@ -12,7 +12,7 @@ Public Class frmSQLCmdMain
             ConnectionStatus = 0
             frmSQLCmdMain_Activated(Me, New System.EventArgs())
         ElseIf sBtn = "切断" Then
-            UpdSqlList(My.Application.Info.DirectoryPath & "\lstSQLCommander.CON.txt")
+            UpdSqlList(My.Application.Info.DirectoryPath & "\" & CON_LST_FILE)
             ConOff()
             ConnectionStatus = -1
             ' The handler is called directly because an already active form raises no Activated
@@ -34,8 +34,8 @@ Public Class frmSQLCmdMain
         Dim sSQL As String
         Dim iLen As Integer
 
-        ' Modes 140 and 141 take the SQL from the connection object, not from the text box.
-        If g_clsConData.ptyConMode = 140 Or g_clsConData.ptyConMode = 141 Then          '>>>1.0.2.0 コマンドライン実行対応('140:SQL指定 '141:SQLFile指定)
+        ' These modes take the SQL from the connection object, not from the text box.
+        If g_clsConData.ptyConMode = DBconMode.ChkCHR Or g_clsConData.ptyConMode = DBconMode.ChkCHRComp Then          '>>>1.0.2.0 コマンドライン実行対応('140:SQL指定 '141:SQLFile指定)
             sSQL = g_clsConData.ptySqlCommand
         Else
             iLen = txtSQL.SelectionLength

@@ -43,8 +43,7 @@ Module modSQLCmd
     Public Const CPY_LST_FILE As String = "lstSQLCommander.CPY.txt" 'コピー句リストファイル
     ''' <summary>
     ''' Connection lines have the form &lt;DSN&gt;:=&lt;user&gt;/&lt;password&gt; and may end with
-    ''' &lt;RE&gt;. The &lt;SQL&gt; block comes after them. PrcExit writes this name as a literal,
-    ''' so a rename has to be made in both places.
+    ''' &lt;RE&gt;. The &lt;SQL&gt; block comes after them.
     ''' </summary>
     Public Const CON_LST_FILE As String = "lstSQLCommander.CON.txt" 'コネクトリストファイル
                                                                     'グローバル変数定義
@@ -206,7 +205,7 @@ Module modSQLCmd
     '------------------------------------------------------------------------------
     Public Function PrcExit() As Boolean
         '   SQLコマンド表示の更新
-        Call UpdSqlList(My.Application.Info.DirectoryPath & "\" & "lstSQLCommander.CON.txt")
+        Call UpdSqlList(My.Application.Info.DirectoryPath & "\" & CON_LST_FILE)
 
         'DBのクローズ
         Call ConOff()
@@ -723,7 +722,7 @@ L0:
             to_fle = FreeFile()             '出力ファイルを開く
             FileOpen(to_fle, h_sLstFile, OpenMode.Output)
 
-            w_comm = "<" & w_dbName & ">:=<" & w_user & ">/<" & w_pass & ">" & "<RE>" 'コマンドパラメータ設定
+            w_comm = "<" & w_dbName & ">:=<" & w_user & ">/<" & w_pass & ">" & ParamMarker 'コマンドパラメータ設定
             PrintLine(to_fle, w_comm)
 
             FileClose(to_fle)               '出力ファイルのクローズ
