@@ -41,7 +41,7 @@ using Microsoft.CSharp;
             cParams.ReferencedAssemblies.Add("mscorlib.dll");
 
             // 「出力アセンブリ名」を指定する
-            cParams.OutputAssembly = (dllFileName);
+            cParams.OutputAssembly = dllFileName;
 
             // コンパイルさせるC#のソース
             string src =
@@ -104,9 +104,6 @@ using Microsoft.CSharp;
                             System.Globalization.CultureInfo.CurrentCulture);
 
             retMess = mess;
-            EnumerableRowCollection<DataRow> qData;
-            qData =
-                (EnumerableRowCollection<DataRow>)vobj;
-            return qData;
+            return (EnumerableRowCollection<DataRow>)vobj;
         }
     }

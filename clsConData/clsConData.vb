@@ -823,7 +823,7 @@ FUNC_ERR:
                 ' These modes open the file itself, so Data Source is the full path rather than
                 ' its folder.
                 GetConStr_Str = GetConStr_Str & "Data Source=" & clsCmnFile.CnvFNFullPathName(sDatFile, False) & ";"
-                GetConStr_Str = GetConStr_Str & "Extended Properties=" & Chr(34) & "Excel 8.0;HDR=NO" & Chr(34) & ""
+                GetConStr_Str = GetConStr_Str & "Extended Properties=" & Chr(34) & "Excel 8.0;HDR=NO" & Chr(34)
 
                 sConName = clsCmnFile.CnvFNFileName(sDatFile, False)
                 sConFile = "XLSﾃﾞｰﾀ"
@@ -1390,7 +1390,6 @@ FUNC_ERR:
         ' ******************************************************************************
         ' ***   変数定義
         ' ******************************************************************************
-        Dim tblRow As DataRow
         ' Fills g_tblInfo(1..n) from a table list with one row per table, and slot 0 stays empty.
         ' A missing column makes the Catch return False without a message, leaving the rows read
         ' so far in place.
@@ -1454,7 +1453,6 @@ FUNC_ERR:
         ' ******************************************************************************
         ' ***   変数定義
         ' ******************************************************************************
-        Dim tblRow As DataRow
         ' Fills g_fldInfo(1..n) from a reader's schema table, which has one row per result column,
         ' and adds ColumnSize and NumericPrecision into slot 0.
         Dim iCtr As Integer
@@ -1922,7 +1920,7 @@ FUNC_ERR:
                 GetDriverNo_No = 270
 
             Else
-                sErrMess = "ODBCドライバの判定に失敗しました /" & h_sDriver & ""
+                sErrMess = "ODBCドライバの判定に失敗しました /" & h_sDriver
             End If
 
             Return GetDriverNo_No

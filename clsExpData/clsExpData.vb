@@ -661,7 +661,7 @@ Public Class clsExpData
                 h_sProBar.Value = iRowCnt
                 Application.DoEvents()
                 '
-                sSBl.Append("INSERT INTO " & sTblName & "")
+                sSBl.Append("INSERT INTO " & sTblName)
                 '
                 If bTitle = True Then
                     For iColCnt = 1 To iColMax

@@ -29,7 +29,7 @@ Friend Class frmSQLCmdFilter
 			If UseLinqSql Then
                 ' The filter runs on a copy of the LINQ rows. CopyToDataTable throws on an empty
                 ' sequence, which ends in the failure message.
-                dvData = New DataView(DirectCast(LinqRows.CopyToDataTable, System.Data.DataTable))
+                dvData = New DataView(LinqRows.CopyToDataTable)
             Else
                 dvData = New DataView(g_clsConData.ptyDatSet.Tables(0))
             End If

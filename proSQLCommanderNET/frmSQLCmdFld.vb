@@ -38,7 +38,7 @@ Friend Class frmSQLCmdFld
 		Dim sLinq As String = ""
 		Dim sTbl As String
 
-		bLnq = IIf(Me.Text Like "*LINQ*", True, False)
+		bLnq = Me.Text Like "*LINQ*"
 		' The table name sits between "LINQ[" and the last two title characters, e.g. "x
 		' LINQ[row])" gives "row".
 		sTbl = Mid(Text, (InStr(Text, "LINQ[", CompareMethod.Binary)) + 5)

@@ -56,10 +56,9 @@ Public Class frmSQLCmdLinq
 
                 If Not LinqRows Is Nothing Then
 
-                    ' CopyToDataTable throws when there are no rows, and the cast fails if the
-                    ' query does not return DataRows. Both cases end in the Catch below, so the
-                    ' no-data message only appears when the filter removes every row.
-                    oDv = New DataView(CType(LinqRows, IEnumerable(Of DataRow)).CopyToDataTable)
+                    ' CopyToDataTable throws when there are no rows, which ends in the Catch below,
+                    ' so the no-data message only appears when the filter removes every row.
+                    oDv = New DataView(LinqRows.CopyToDataTable)
 
                     ' The global filter and sort are reapplied to the new view. An empty setting
                     ' becomes Nothing.

@@ -120,7 +120,7 @@ Public Class frmSQLCmdSet
             If CType(h_oCmbBox.Items.Item(iIdx - 1), ListItemData).Value = h_sText Then
                 'ユーザー定義_ListItemData.Value(VALUE)がテキストの場合
                 ' コンボボックスのテキストプロパティに該当のユーザー定義_ListItemData.Text(表示値)を設定する
-                h_oCmbBox.Text = CStr(h_oCmbBox.Items.Item(iIdx - 1).ToString)
+                h_oCmbBox.Text = h_oCmbBox.Items.Item(iIdx - 1).ToString
                 Exit For
             End If
         Next
@@ -129,7 +129,7 @@ Public Class frmSQLCmdSet
         ' this is called.
         If iIdx > h_oCmbBox.Items.Count Then
             ' ループが最後まで循環した場合、初期値をコンボボックスのテキストプロパティに設定する
-            h_oCmbBox.Text = CStr(h_oCmbBox.Items.Item(0).ToString)
+            h_oCmbBox.Text = h_oCmbBox.Items.Item(0).ToString
         End If
 
         Call h_oCmbBox.Refresh()

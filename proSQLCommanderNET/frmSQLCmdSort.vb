@@ -74,11 +74,9 @@ Public Class frmSQLCmdSort
 
     Private Sub frmSQLCmdSort_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
-        Dim blnCtrl As Boolean = True
-
         ' Select Case True takes the first modifier that matches, so Ctrl wins over Shift and Alt,
         ' and Ctrl+Shift counts as Ctrl.
-        Select Case blnCtrl
+        Select Case True
             'Controlキーが押されていた場合
             Case e.Control
                 Select Case e.KeyCode

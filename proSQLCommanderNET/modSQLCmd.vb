@@ -564,13 +564,11 @@ L2:
     '------------------------------------------------------------------------------
     Public Function GetConList(ByVal h_sLstFile As String, Optional h_sODBCName As String = "") As Boolean
         Dim fm_fle As Int16         '出力ファイルハンドル
-        Dim iFmx As Integer         '添字
         Dim w_dbName As String = ""     'データベース名
         Dim w_user  As String = ""      'ユーザー名
         Dim w_pass  As String = ""      'パスワード
         Dim w_sqlCom As String = ""     'データベース名
         Dim bRtn As Boolean             '処理結果
-        Dim w_att() As String           '属性情報
 
 
         ' Returns True when the file is missing or a connection entry was found. It returns False
@@ -814,7 +812,7 @@ L0:
             ' upper-cased. "<DB1:drv>" matches only the item "DB1:drv", not "TESTDB10:drv".
             w_temp = Replace(w_temp, "<", "")
             w_temp = Replace(w_temp, ">", "")
-            w_temp1 = "" & StrConv(CType(frmSQLCmdCon.cmbDb.Items(i), ListItemData).Value, vbUpperCase) & ""
+            w_temp1 = StrConv(CType(frmSQLCmdCon.cmbDb.Items(i), ListItemData).Value, vbUpperCase)
             If w_temp1 = w_temp Then
                 frmSQLCmdCon.cmbDb.Text = CType(frmSQLCmdCon.cmbDb.Items(i), ListItemData).Value
                 Exit For
@@ -843,7 +841,6 @@ L0:
     '------------------------------------------------------------------------------
     Public Function PutTblTblList(ByRef h_oTxtBox As TextBox, Optional ByVal h_sDefTbl As String = "") As Boolean
         Dim i As Integer
-        Dim w_index As Integer = 0
 
         ' The target box is stored globally before the modal dialog opens.
         g_oTxtBox = h_oTxtBox               '出力テキストボックス名
@@ -881,7 +878,6 @@ L0:
     '   返り値       : 
     '------------------------------------------------------------------------------
     Public Function PutTblFldList(ByRef h_oTxtBox As TextBox, ByVal h_dDatSet As DataSet, Optional ByVal h_sLnq As String = "") As Boolean
-        Dim i As Integer
         ' With no DataSet the function returns False and no dialog is shown.
         If h_dDatSet Is Nothing Then Exit Function
 
@@ -914,7 +910,6 @@ L0:
     '------------------------------------------------------------------------------
     Public Function SetTblList(ByVal h_dDatSet As DataSet) As Boolean
         Dim i As Integer
-        Dim w_index As Integer = 0
 
         frmSQLCmdFld.cmbTbl.Items.Clear()         'コンボボックスの消去
         For i = 1 To h_dDatSet.Tables.Count     'テーブル数の取得
@@ -1356,18 +1351,6 @@ L0:
                     ByRef h_oLinqSet As System.Data.EnumerableRowCollection(Of System.Data.DataRow)) As Boolean
         Dim sErrorMessages As String = ""
         Try
-            'get a new Vb compiler  
-            Dim objVbComplier As System.CodeDom.Compiler.CodeDomProvider = New Microsoft.VisualBasic.VBCodeProvider
-            'set up our parameters  
-            Dim options As New System.CodeDom.Compiler.CompilerParameters
-            Dim objVBCodeProvider As New Microsoft.VisualBasic.VBCodeProvider
-
-            With options
-                .GenerateExecutable = True    'compile out as an exe  
-                .GenerateInMemory = True
-                .TreatWarningsAsErrors = False
-            End With
-
             'code to get the mods in the source file  
             Dim sCode As New System.Text.StringBuilder
 
@@ -1416,9 +1399,9 @@ L0:
             ' function is Shared, so it is invoked without an instance; h_oLinqSet comes back ByRef.
             Dim t As Type = asm.GetType("modLinqCmd")
             Dim oArgs() As Object = {h_sLinqSQL, h_oLinqSet}
-            Dim result As String = CType(t.InvokeMember("GetFromLnq",
+            Dim result As Boolean = t.InvokeMember("GetFromLnq",
                                     Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static,
-                                    Nothing, Nothing, oArgs), String)
+                                    Nothing, Nothing, oArgs)
             h_oLinqSet = oArgs(1)
 
             If cr.Errors.Count > 0 Then
@@ -1430,7 +1413,7 @@ L0:
 
             End If
 
-            Return CBool(result)
+            Return result
 
         Catch ex As Exception
             'コンパイル・実行の失敗は、コンパイラの出力と共に表示する
