@@ -990,13 +990,13 @@ FUNC_ERR:
     ' ***
     ' ***   機能        : 指定接続モードに対応するデータセットを返す
     ' ***
-    ' ***   引き数      : h_bConMode 
+    ' ***   引き数      : h_bCnvFile 
     ' ***   戻り値      :
     ' ***
     ' ***   GetDataSet  : TRUE 正常
     ' ***                 FALSE 異常
     ' *********************************************************************************************
-    Public Function GetDataSet(Optional ByVal h_bConMode As Boolean = False) As Boolean
+    Public Function GetDataSet(Optional ByVal h_bCnvFile As Boolean = False) As Boolean
 
         ' ******************************************************************************
         ' ***   変数定義
@@ -1010,7 +1010,7 @@ FUNC_ERR:
 
         ' Loads data for the current iConMode into a new DataSet and, when bFldInfo is set, fills
         ' g_fldInfo. It returns True on success. On any failure it returns False, and sErrMess
-        ' then holds the mode, the connection string and the SQL text. h_bConMode matters only for
+        ' then holds the mode, the connection string and the SQL text. h_bCnvFile matters only for
         ' mode 110. Both OLE DB and ODBC objects are created, but only the branch for the mode
         ' uses them.
         Dim odbConData As New Odbc.OdbcConnection
@@ -1060,11 +1060,11 @@ FUNC_ERR:
                 '**************************************************************
                 '   mode 110 text / 111 text+lf / 120 csv / 121 csv+hed / 130 excel / 131 excel+hed
                 Case 110, 111, 120, 121, 130, 131, 150, 160, 170, 171
-                    ' Only mode 110 with h_bConMode True converts the file first. The copy is
+                    ' Only mode 110 with h_bCnvFile True converts the file first. The copy is
                     ' written under the _cl name before Fill, because the connection below reads
                     ' whatever file the SQL names in that folder. iRecSize must hold the record
                     ' length in bytes beforehand. After Clear it is 0, which yields an empty copy.
-                    If iConMode = 110 And h_bConMode = True Then
+                    If iConMode = 110 And h_bCnvFile = True Then
                         ' at the creation of TSV file, no defalt CRLF is added
                         If CnvFileData(sDatFile, CnvFileName(sDatFile), iRecSize, sErrMess) = False Then
                             ' The exception carries this text into the Catch below, which rebuilds
@@ -1769,7 +1769,7 @@ FUNC_ERR:
         ' ***   変数定義
         ' ******************************************************************************
         Dim sConStr As String = ""
-        Dim oleConeciton As New OdbcConnection
+        Dim odbConData As New OdbcConnection
         Dim DbCommand As New OdbcCommand
 
         ' ******************************************************************************
@@ -1784,13 +1784,13 @@ FUNC_ERR:
 
             '
             'Parameter to Specify
-            oleConeciton.ConnectionString = sConStr   'Specify a channel name
+            odbConData.ConnectionString = sConStr   'Specify a channel name
             ' Runs sSqlCommand once as a non-query over an ODBC connection built for the current
             ' mode. iRecCnt was reset first, so it reads 0 after any failure.
-            oleConeciton.Open()                       'Open the connection
+            odbConData.Open()                       'Open the connection
 
 
-            Select Case oleConeciton.State
+            Select Case odbConData.State
                 Case ConnectionState.Closed
                     sErrMess = "接続に失敗しました。/接続エラー"
                     Exit Function
@@ -1811,7 +1811,7 @@ FUNC_ERR:
             ' コマンドを実行する
             '
             'Specify the connection
-            DbCommand.Connection = oleConeciton
+            DbCommand.Connection = odbConData
             'Specify the commandtype
             DbCommand.CommandType = CommandType.Text
             'Specify the code
@@ -1820,8 +1820,8 @@ FUNC_ERR:
             iRecCnt = DbCommand.ExecuteNonQuery()
             'Close
             DbCommand.Dispose()
-            oleConeciton.Close()
-            oleConeciton.Dispose()
+            odbConData.Close()
+            odbConData.Dispose()
 
             ExeOdbcCmd = True
 
@@ -1845,7 +1845,7 @@ FUNC_ERR:
             ' ***   終了処理
             ' ******************************************************************************
             DbCommand.Dispose()
-            oleConeciton.Dispose()
+            odbConData.Dispose()
 
         End Try
 

@@ -280,7 +280,7 @@ Public Class clsExpData
         End Try
     End Function
 
-    Public Function PutExpMain(ByRef h_sProBar As ProgressBar) As Boolean
+    Public Function PutExpMain(ByRef h_oProBar As ProgressBar) As Boolean
         '
         Try
             '
@@ -293,23 +293,23 @@ Public Class clsExpData
 
             ' The bar runs from 0 to the row count, and the mode functions move it to the current
             ' 1-based row.
-            h_sProBar.Value = iRowCnt
-            h_sProBar.Minimum = iRowCnt
-            h_sProBar.Maximum = iRowMax
+            h_oProBar.Value = iRowCnt
+            h_oProBar.Minimum = iRowCnt
+            h_oProBar.Maximum = iRowMax
             '
             Select Case sConMode
                 Case "CSV"
-                    PutExpMain = PutExpCsv(oDatTbl, sExpFile, h_sProBar)
+                    PutExpMain = PutExpCsv(oDatTbl, sExpFile, h_oProBar)
                 Case "TXT"
-                    PutExpMain = PutExpTsv(oDatTbl, sExpFile, h_sProBar)
+                    PutExpMain = PutExpTsv(oDatTbl, sExpFile, h_oProBar)
                 Case "XLS"
-                    PutExpMain = PutExpXls(oDatTbl, sExpFile, h_sProBar)
+                    PutExpMain = PutExpXls(oDatTbl, sExpFile, h_oProBar)
                 Case "SQL"
-                    PutExpMain = PutExpSql(oDatTbl, sExpFile, h_sProBar)
+                    PutExpMain = PutExpSql(oDatTbl, sExpFile, h_oProBar)
                 Case "INI"
-                    PutExpMain = PutExpIni(oDatTbl, sExpFile, h_sProBar)
+                    PutExpMain = PutExpIni(oDatTbl, sExpFile, h_oProBar)
                 Case "COB"
-                    PutExpMain = PutExpCob(oDatTbl, sExpFile, h_sProBar)
+                    PutExpMain = PutExpCob(oDatTbl, sExpFile, h_oProBar)
             End Select
             '
             If bStpFlg = True Then
@@ -401,7 +401,7 @@ Public Class clsExpData
 
     Private Function PutExpCsv(ByVal h_oDatTbl As DataView,
                                ByVal h_sExpFile As String,
-                               ByRef h_sProBar As ProgressBar) As Boolean
+                               ByRef h_oProBar As ProgressBar) As Boolean
         '
         Dim sSBl As New StringBuilder
         Dim sExpTxt As IO.StreamWriter = Nothing
@@ -422,7 +422,7 @@ Public Class clsExpData
             '
             For iRowCnt = 1 To iRowMax
                 '
-                h_sProBar.Value = iRowCnt
+                h_oProBar.Value = iRowCnt
                 ' DoEvents per row and per column lets the form handle clicks during the export,
                 ' which is how ptyStpFlg can be set. The flag is checked after each column and
                 ' each row.
@@ -469,7 +469,7 @@ Public Class clsExpData
 
     Private Function PutExpTsv(ByVal h_oDatTbl As DataView,
                                ByVal h_sExpFile As String,
-                               ByRef h_sProBar As ProgressBar) As Boolean
+                               ByRef h_oProBar As ProgressBar) As Boolean
         '
         Dim sSBl As New StringBuilder
         Dim sExpTxt As IO.StreamWriter = Nothing
@@ -478,7 +478,7 @@ Public Class clsExpData
             '
             For iRowCnt = 1 To iRowMax
                 '
-                h_sProBar.Value = iRowCnt
+                h_oProBar.Value = iRowCnt
                 Application.DoEvents()
                 '
                 For iColCnt = 1 To iColMax
@@ -524,7 +524,7 @@ Public Class clsExpData
 
     Private Function PutExpXls(ByVal h_oDatTbl As DataView,
                                ByVal h_sExpFile As String,
-                               ByRef h_sProBar As ProgressBar) As Boolean
+                               ByRef h_oProBar As ProgressBar) As Boolean
         '
         '/ Excelクラス
         Dim oExcel As Object = Nothing
@@ -569,7 +569,7 @@ Public Class clsExpData
             '
             For iRowCnt = 1 To iRowMax
                 '
-                h_sProBar.Value = iRowCnt
+                h_oProBar.Value = iRowCnt
                 Application.DoEvents()
                 '
                 For iColCnt = 1 To iColMax
@@ -649,7 +649,7 @@ Public Class clsExpData
 
     Private Function PutExpSql(ByVal h_oDatTbl As DataView,
                                ByVal h_sExpFile As String,
-                               ByRef h_sProBar As ProgressBar) As Boolean
+                               ByRef h_oProBar As ProgressBar) As Boolean
         '
         Dim sSBl As New StringBuilder
         Dim sExpTxt As IO.StreamWriter = Nothing
@@ -658,7 +658,7 @@ Public Class clsExpData
             '
             For iRowCnt = 1 To iRowMax
                 '
-                h_sProBar.Value = iRowCnt
+                h_oProBar.Value = iRowCnt
                 Application.DoEvents()
                 '
                 sSBl.Append("INSERT INTO " & sTblName)
@@ -722,16 +722,16 @@ Public Class clsExpData
 
     Private Function PutExpIni(ByVal h_oDatTbl As DataView,
                                ByVal h_sExpFile As String,
-                               ByRef h_sProBar As ProgressBar) As Boolean
+                               ByRef h_oProBar As ProgressBar) As Boolean
         '
         Try
             '
-            If PutExpCob(h_oDatTbl, clsCmnFile.CnvFNFolderName(h_sExpFile, False) & "\" & WORK_FILE, h_sProBar) = False Then
+            If PutExpCob(h_oDatTbl, clsCmnFile.CnvFNFolderName(h_sExpFile, False) & "\" & WORK_FILE, h_oProBar) = False Then
                 sErrMess = "コピー句の作成に失敗しました。 /" & sErrMess
                 Exit Function
             End If
             '
-            h_sProBar.Value = 0
+            h_oProBar.Value = 0
 
             '/ スキーマ設定
             clsCreSche.Clear()
@@ -758,7 +758,7 @@ Public Class clsExpData
                 Kill(clsCmnFile.CnvFNFolderName(h_sExpFile, False) & "\" & WORK_FILE)
             End If
             '
-            h_sProBar.Value = iRowMax
+            h_oProBar.Value = iRowMax
             Application.DoEvents()
             '
             iRowCnt = 2
@@ -775,7 +775,7 @@ Public Class clsExpData
 
     Private Function PutExpCob(ByVal h_oDatTbl As DataView,
                                ByVal h_sExpFile As String,
-                               ByRef h_sProBar As ProgressBar) As Boolean
+                               ByRef h_oProBar As ProgressBar) As Boolean
         '
         Dim sSBl As New StringBuilder
         Dim sExpTxt As IO.StreamWriter = Nothing
@@ -810,7 +810,7 @@ Public Class clsExpData
             sExpTxt.Write(sSBl.ToString)
             sExpTxt.Flush()
             '
-            h_sProBar.Value = iRowMax
+            h_oProBar.Value = iRowMax
 
             Application.DoEvents()
 
@@ -831,7 +831,7 @@ Public Class clsExpData
         End Try
     End Function
 
-    Private Function CnvDatToRPad(ByVal h_sData As String, ByVal h_iByte As Integer, Optional ByVal h_bFldWide As Boolean = False, Optional ByVal h_bSpc As String = " ") As String
+    Private Function CnvDatToRPad(ByVal h_sData As String, ByVal h_iByte As Integer, Optional ByVal h_bFldWide As Boolean = False, Optional ByVal h_sSpc As String = " ") As String
         '/ **********************************************************************
         '/
         '/   機能    : データを右埋めする関数
@@ -848,7 +848,7 @@ Public Class clsExpData
             sBuff = h_sData
         Else
             If h_iByte > 1 Then
-                sBuff = h_sData & Replace(Space(h_iByte - h_sData.Length), " ", h_bSpc)
+                sBuff = h_sData & Replace(Space(h_iByte - h_sData.Length), " ", h_sSpc)
             Else
                 sBuff = h_sData
             End If
@@ -859,12 +859,12 @@ Public Class clsExpData
             sBuff = StrConv(sBuff, vbWide)
         End If
         '
-        If System.Text.Encoding.Default.GetByteCount(h_bSpc) = 1 Then
-            ' Every full-width form of h_bSpc becomes two one-byte pad characters, so each pad
+        If System.Text.Encoding.Default.GetByteCount(h_sSpc) = 1 Then
+            ' Every full-width form of h_sSpc becomes two one-byte pad characters, so each pad
             ' position keeps a two-byte width. "ID" at width 4 becomes full-width "ＩＤ" followed by
             ' four half-width spaces. Full-width spaces already in the data are split the same
             ' way.
-            sBuff = Replace(sBuff, StrConv(h_bSpc, vbWide), h_bSpc & h_bSpc)
+            sBuff = Replace(sBuff, StrConv(h_sSpc, vbWide), h_sSpc & h_sSpc)
         End If
         '
         CnvDatToRPad = sBuff
@@ -874,7 +874,7 @@ Public Class clsExpData
     ''' <summary>
     ''' This mirrors CnvDatToRPad but puts the padding in front.
     ''' </summary>
-    Private Function CnvDatToLPad(ByVal h_sData As String, ByVal h_iByte As Integer, Optional ByVal h_bFldWide As Boolean = False, Optional ByVal h_bSpc As String = " ") As String
+    Private Function CnvDatToLPad(ByVal h_sData As String, ByVal h_iByte As Integer, Optional ByVal h_bFldWide As Boolean = False, Optional ByVal h_sSpc As String = " ") As String
         '/ **********************************************************************
         '/
         '/   機能    : データを左埋めする関数
@@ -889,7 +889,7 @@ Public Class clsExpData
             sBuff = h_sData
         Else
             If h_iByte > 1 Then
-                sBuff = Replace(Space(h_iByte - h_sData.Length), " ", h_bSpc) & h_sData
+                sBuff = Replace(Space(h_iByte - h_sData.Length), " ", h_sSpc) & h_sData
             Else
                 sBuff = h_sData
             End If
@@ -899,8 +899,8 @@ Public Class clsExpData
             sBuff = StrConv(sBuff, vbWide)
         End If
         '
-        If System.Text.Encoding.Default.GetByteCount(h_bSpc) = 1 Then
-            sBuff = Replace(sBuff, StrConv(h_bSpc, vbWide), h_bSpc & h_bSpc)
+        If System.Text.Encoding.Default.GetByteCount(h_sSpc) = 1 Then
+            sBuff = Replace(sBuff, StrConv(h_sSpc, vbWide), h_sSpc & h_sSpc)
         End If
         '
         CnvDatToLPad = sBuff

@@ -107,8 +107,8 @@ Public Class frmSQLCmdCon
         Dim bufferlen As Short
         Dim descrlen As Short
         Dim retcode As Short
-        Dim Drivers As New CmnFixStrDef(256)
-        Dim Descrive As New CmnFixStrDef(256)
+        Dim DataSource As New CmnFixStrDef(256)
+        Dim Description As New CmnFixStrDef(256)
         Dim ConStr As String
         Dim iCNT As Integer
 
@@ -118,22 +118,22 @@ Public Class frmSQLCmdCon
             MsgBox("HENV の取得に失敗しました！")
         Else
             ' SQL_FETCH_FIRST restarts the enumeration. Later calls use SQL_FETCH_NEXT.
-            retcode = SQLDataSourcesA(henv, SQL_FETCH_FIRST, Drivers.Value, _
-             256, bufferlen, Descrive.Value, 256, descrlen)
+            retcode = SQLDataSourcesA(henv, SQL_FETCH_FIRST, DataSource.Value, _
+             256, bufferlen, Description.Value, 256, descrlen)
             If retcode < 0 Then
                 MsgBox("SQLDataSourcesA()の呼び出しでエラー！")
             Else
                 ' Mid with the returned lengths drops the unused part of the 256-character
                 ' buffers.
-                ConStr = Mid(Drivers.Value, 1, bufferlen) & ":" & Mid(Descrive.Value, 1, descrlen)
+                ConStr = Mid(DataSource.Value, 1, bufferlen) & ":" & Mid(Description.Value, 1, descrlen)
                 iCNT += 1
                 cmbDb.Items.Add(New ListItemData(ConStr, iCNT))
                 Do While retcode >= 0
-                    retcode = SQLDataSourcesA(henv, SQL_FETCH_NEXT, Drivers.Value, _
-                     256, bufferlen, Descrive.Value, 256, descrlen)
+                    retcode = SQLDataSourcesA(henv, SQL_FETCH_NEXT, DataSource.Value, _
+                     256, bufferlen, Description.Value, 256, descrlen)
                     ' SQL_NO_DATA_FOUND means the list is exhausted. It is not an error.
                     If retcode = SQL_NO_DATA_FOUND Then Exit Do
-                    ConStr = Mid(Drivers.Value, 1, bufferlen) & ":" & Mid(Descrive.Value, 1, descrlen)
+                    ConStr = Mid(DataSource.Value, 1, bufferlen) & ":" & Mid(Description.Value, 1, descrlen)
                     iCNT += 1
                     cmbDb.Items.Add(New ListItemData(ConStr, iCNT))
                 Loop

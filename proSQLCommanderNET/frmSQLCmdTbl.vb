@@ -13,7 +13,7 @@ Public Class frmSQLCmdTbl
 
     ''-------------------------------------------------------------------------------
     'テーブル一覧画面のキー制限
-    Private Sub frmSQLCmdFld_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmSQLCmdTbl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         ' Enter and Escape both close, and closing always inserts the selection.
         Select Case e.KeyCode
@@ -31,7 +31,7 @@ Public Class frmSQLCmdTbl
 
     '-------------------------------------------------------------------------------
     'フォーム終了時、選択テーブル名をテキストボックスに設定する
-    Private Sub frmSQLCmdFld_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmSQLCmdTbl_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Runs on every way of closing, including the title bar button.
         SetTblStr()
     End Sub

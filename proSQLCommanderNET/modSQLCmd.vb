@@ -1290,17 +1290,17 @@ L0:
     '------------------------------------------------------------------------------
     Public Function GetTitleName(ByVal h_sHtmFileName As String) As String
         Dim iTitle As Integer = 0       'タイトル位置
-        Dim iFmx As Int16               'ファイルハンドル
+        Dim fm_fle As Int16               'ファイルハンドル
         Dim w_sData As String = ""      'データ
 
         Try
             '   HTMLのオープン
             If g_clsCmnFile.ChkFNFile(h_sHtmFileName) Then
-                iFmx = FreeFile()                      'ファイルを開く
-                FileOpen(iFmx, h_sHtmFileName, OpenMode.Input)
-                Do While EOF(iFmx) = False                    '入力ファイ終わりまで
+                fm_fle = FreeFile()                      'ファイルを開く
+                FileOpen(fm_fle, h_sHtmFileName, OpenMode.Input)
+                Do While EOF(fm_fle) = False                    '入力ファイ終わりまで
                     System.Windows.Forms.Application.DoEvents()
-                    g_sTmp = LineInput(iFmx).ToUpper      'レコードの取得
+                    g_sTmp = LineInput(fm_fle).ToUpper      'レコードの取得
 
                     iTitle = InStr(g_sTmp, HTM_TITLE_ST)       '
                     If iTitle > 0 Then                         '<TITLE>のとき
@@ -1314,7 +1314,7 @@ L0:
                         Exit Do
                     End If
                 Loop
-                FileClose(iFmx)               'ファイルのクローズ
+                FileClose(fm_fle)               'ファイルのクローズ
             End If
 
             ' A missing file or a file without a title gives "".
@@ -1324,7 +1324,7 @@ L0:
             Return "ﾀｲﾄﾙ不明"
 
         Finally
-            iFmx = 0
+            fm_fle = 0
         End Try
 
     End Function
