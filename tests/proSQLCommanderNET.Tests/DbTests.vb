@@ -1,7 +1,7 @@
 Imports System.Data.Odbc
 Imports System.IO
 
-''' <summary>データベース (ODBC, PostgreSQL): J3 接続, J5 SELECT, J6 DML, J7 補助, J8 切断, J9 フィルタ, J10 ソート, J12 出力</summary>
+''' <summary>データベース (ODBC, PostgreSQL): 接続, SELECT, DML, 補助, 切断, フィルタ, ソート, 出力</summary>
 Public Class DbTests
     Private Const DSN As String = "SQLCMD_TEST:PostgreSQL Unicode"
 
@@ -35,7 +35,7 @@ Public Class DbTests
         CallHandler(MyProject.Forms.frmSQLCmdMain, "frmSQLCmdMain_KeyDown", New KeyEventArgs(h_iKey))
     End Sub
 
-    ''' <summary>J3 接続と J8 切断: 接続一覧に保存され、次の起動で DSN・ユーザー・パスワード・SQL が戻る。</summary>
+    ''' <summary>接続と切断: 接続一覧に保存され、次の起動で DSN・ユーザー・パスワード・SQL が戻る。</summary>
     <Fact>
     Public Sub ConnectSavesAndRestoresConnection()
         InitProgram()
@@ -68,7 +68,7 @@ Public Class DbTests
         MyProject.Forms.frmSQLCmdCon.Hide()
     End Sub
 
-    ''' <summary>J5 SELECT と J6 INSERT/UPDATE/DELETE (SQL の誤りはメッセージ)。</summary>
+    ''' <summary>SELECT と INSERT/UPDATE/DELETE (SQL の誤りはメッセージ)。</summary>
     <Fact>
     Public Sub SelectAndDmlRun()
         Dim sMess As String = ConnectDb()
@@ -92,7 +92,7 @@ Public Class DbTests
         Disconnect()
     End Sub
 
-    ''' <summary>J7: Ctrl+T (表の一覧), Ctrl+F (列の一覧) はカーソル位置に名前を入れ、Ctrl+B は各行 (LF 改行も) のコメントを切り替える。</summary>
+    ''' <summary>Ctrl+T (表の一覧), Ctrl+F (列の一覧) はカーソル位置に名前を入れ、Ctrl+B は各行 (LF 改行も) のコメントを切り替える。</summary>
     <Fact>
     Public Sub EditorHelpersInsertNames()
         Dim sMess As String = ConnectDb()
@@ -130,7 +130,7 @@ Public Class DbTests
         Disconnect()
     End Sub
 
-    ''' <summary>J3/J5/J8: 切断の後、メイン画面の 接続 から接続し直すと、ダイアログが閉じたときに 実行 が使え 終了 は使えない。</summary>
+    ''' <summary>切断の後、メイン画面の 接続 から接続し直すと、ダイアログが閉じたときに 実行 が使え 終了 は使えない。</summary>
     <Fact>
     Public Sub ReconnectFromMainWindowSetsButtons()
         Dim sMess As String = ConnectDb()
@@ -145,7 +145,7 @@ Public Class DbTests
         Disconnect()
     End Sub
 
-    ''' <summary>J9 フィルタ, J10 ソート, J12 出力 (CSV/TXT/SQL): 画面どおりの行が既定のオプションで出る (数値の列は数値、負の数も)。</summary>
+    ''' <summary>フィルタ, ソート, 出力 (CSV/TXT/SQL): 画面どおりの行が既定のオプションで出る (数値の列は数値、負の数も)。</summary>
     <Fact>
     Public Sub FilterSortAndExportFollowTheGrid()
         Dim sMess As String = ConnectDb()
@@ -201,8 +201,8 @@ Public Class DbTests
         End Try
     End Sub
 
-    ''' <summary>J11 LINQ: where の問合せで行を絞り、構文誤りは (行:桁) ERR: のメッセージ。
-    ''' J12: LINQ の結果がフィルタで無くなったとき、LINQ が失敗したときの出力はその旨を表示する。</summary>
+    ''' <summary>LINQ: where の問合せで行を絞り、構文誤りは (行:桁) ERR: のメッセージ。
+    ''' LINQ の結果がフィルタで無くなったとき、LINQ が失敗したときの出力はその旨を表示する。</summary>
     <Fact>
     Public Sub LinqQueryFiltersGrid()
         Dim sMess As String = ConnectDb()

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>J4 データファイル接続, J5 SELECT (ファイル), J12 INI/COB, J13 スキーマ設定</summary>
+''' <summary>データファイル接続, SELECT (ファイル), INI/COB, スキーマ設定</summary>
 Public Class FileTests
 
     Private Function MakeCopybook(ByVal h_sDir As String, ByVal ParamArray h_sLines() As String) As String
@@ -49,7 +49,7 @@ Public Class FileTests
         Assert.False(File.Exists(Path.Combine(sDir, "schema.ini")))
     End Sub
 
-    ''' <summary>改行付き固定長 (型1) とスキーマ設定画面 (J13): 更新した値が次の schema.ini に出る。</summary>
+    ''' <summary>改行付き固定長 (型1) とスキーマ設定画面: 更新した値が次の schema.ini に出る。</summary>
     <Fact>
     Public Sub SchemaSettingsGoIntoNextSchemaFile()
         InitProgram()
@@ -187,7 +187,7 @@ Public Class FileTests
         End Try
     End Sub
 
-    ''' <summary>Excel (型4: 見出しなし, 型5: 見出しあり) の接続・SELECT と XLS 出力 (J12)。</summary>
+    ''' <summary>Excel (型4: 見出しなし, 型5: 見出しあり) の接続・SELECT と XLS 出力。</summary>
     <Fact>
     Public Sub ExcelFileConnectsAndExportsXls()
         Dim sDir As String = NewWorkDir()
@@ -232,7 +232,7 @@ Public Class FileTests
         End Try
     End Sub
 
-    ''' <summary>J12 COB / INI: 結果の項目からコピー句と schema.ini を書く。</summary>
+    ''' <summary>COB / INI: 結果の項目からコピー句と schema.ini を書く。</summary>
     <Fact>
     Public Sub CopybookAndSchemaExport()
         Dim sDir As String = NewWorkDir()

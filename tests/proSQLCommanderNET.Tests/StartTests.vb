@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>J1 起動, J2 ODBC データソース一覧, J14 印刷</summary>
+''' <summary>起動, ODBC データソース一覧, 印刷</summary>
 Public Class StartTests
 
     <Fact>
@@ -42,7 +42,7 @@ Public Class StartTests
         Assert.False(oCmn.ChkFNFile(sFile))
     End Sub
 
-    ''' <summary>J15: ODBC ボタンが stubs の odbcad32.exe を起動し、ダイアログはそのまま使える。</summary>
+    ''' <summary>ODBC ボタンが stubs の odbcad32.exe を起動し、ダイアログはそのまま使える。</summary>
     <Fact>
     Public Sub OdbcButtonRunsAdministratorStandIn()
         Dim sStubs As String = Path.Combine(Path.GetDirectoryName(TestsDir()), "stubs")
@@ -53,7 +53,7 @@ Public Class StartTests
         fCon.Hide()
     End Sub
 
-    ''' <summary>J1: 未接続のメイン画面が前面に来ると接続ダイアログが開く。</summary>
+    ''' <summary>未接続のメイン画面が前面に来ると接続ダイアログが開く。</summary>
     <Fact>
     Public Sub MainWindowActivatedOpensConnectDialog()
         InitProgram()
