@@ -182,7 +182,7 @@ Module modSQLCmd
         g_clsLnqData = New LinqData                 'Linq条件作成クラス
 
         '       起動パラメータに寄るコンソールスキップ
-        Dim sComp As String = Replace(VB.Trim(VB.Command), """", "")   'コマンドライン (空白を含むパスの引用符は外す)
+        Dim sComp As String = VB.Trim(VB.Command).Replace("""", "")   'コマンドライン (空白を含むパスの引用符は外す)
         ' The whole trimmed command line, without quotes, is taken as one path. It fills the
         ' connect form only when Dir finds the file.
         If sComp <> "" And Dir(sComp) <> "" Then

@@ -53,6 +53,21 @@ Public Class StartTests
         fCon.Hide()
     End Sub
 
+    ''' <summary>引数なしの起動 (mono で exe を実行): 例外で終わらず、画面を開いたまま動き続ける。</summary>
+    <Fact>
+    Public Sub StartWithoutArgumentKeepsRunning()
+        Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim oInfo As New ProcessStartInfo("mono", Path.Combine(sDir, "proSQLCommanderNET.exe")) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .WorkingDirectory = sDir}
+        Using oProc As Process = Process.Start(oInfo)
+            Dim bExited As Boolean = oProc.WaitForExit(5000)
+            If Not bExited Then oProc.Kill()
+            Dim sOut As String = oProc.StandardOutput.ReadToEnd & oProc.StandardError.ReadToEnd
+            Assert.False(bExited, sOut)
+            Assert.DoesNotContain("Unhandled Exception", sOut)
+        End Using
+    End Sub
+
     ''' <summary>未接続のメイン画面が前面に来ると接続ダイアログが開く。</summary>
     <Fact>
     Public Sub MainWindowActivatedOpensConnectDialog()
